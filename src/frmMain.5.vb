@@ -89,7 +89,7 @@ Partial Public Class frmMain
         Dim i As Integer
         For i = 1 To bitm.imageCount
             br.BaseStream.Position = bitm.firstOffset + (116 * (i - 1))
-            bitm.bitmInfo(1).itemoffset = br.BaseStream.Position
+            bitm.bitmInfo(i).itemoffset = br.BaseStream.Position
 
             Dim trash As Integer = br.ReadInt32
             bitm.bitmInfo(i).Width = br.ReadInt16
@@ -163,7 +163,7 @@ Partial Public Class frmMain
         Dim i As Integer
         For i = 1 To bitm.imageCount
             BR.BaseStream.Position = bitm.firstOffset + (116 * (i - 1))
-            bitm.bitmInfo(1).itemoffset = BR.BaseStream.Position
+            bitm.bitmInfo(i).itemoffset = BR.BaseStream.Position
 
             Dim trash As Integer = BR.ReadInt32
             bitm.bitmInfo(i).Width = BR.ReadInt16
@@ -481,10 +481,11 @@ Partial Public Class frmMain
                 End Select
 
                 For k = 0 To (BitCount / 8) - 1
+                    outBin(s + k) = bin(d + k)
                 Next
             Next
         Next
-        Return bin
+        Return outBin
     End Function
 #End Region
 #Region "Bitmap Formats"

@@ -363,4 +363,241 @@ Partial Public Class frmMain
         End If
     End Function
 
+#Region " Windows and Maps "
+    Public t3hMagic As Long
+    Public reloaded As Boolean
+
+    Private Sub mnuFileOpenMap_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles mnuFileOpenMap.Click
+        OpenMap()
+    End Sub
+
+    Private Sub mnuFileCloseMap_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles mnuFileCloseMap.Click
+        CloseMap()
+    End Sub
+
+    Private Sub mnuFileExit_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles mnuFileExit.Click
+        Me.Close()
+    End Sub
+
+    ''' <summary>
+    ''' A checked Windows item shows its window and an unchecked one hides it. The four editors
+    ''' also switch their Enabled flags, which DisplayTagInfo reads, and show the selected tag.
+    ''' </summary>
+    Private Sub mnuWindows_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles mnuWindowsMapTools.Click, mnuWindowsTags.Click, mnuWindowsDependency.Click, mnuWindowsTagEditor.Click, mnuWindowsRawData.Click, mnuWindowsHexEdit.Click
+        Dim items() As MenuItem = {mnuWindowsMapTools, mnuWindowsTags, mnuWindowsDependency, mnuWindowsTagEditor, mnuWindowsRawData, mnuWindowsHexEdit}
+        Dim windows() As Form = {MapSc, TagsSc, DependencySc, TagEditSc, RawDataSc, HexEditSc}
+        Dim i As Integer = Array.IndexOf(items, sender)
+        items(i).Checked = Not items(i).Checked
+        windows(i).Visible = items(i).Checked
+        DependencyScEnabled = mnuWindowsDependency.Checked
+        TagEditScEnabled = mnuWindowsTagEditor.Checked
+        RawDataScEnabled = mnuWindowsRawData.Checked
+        HexEditScEnabled = mnuWindowsHexEdit.Checked
+        If i > 1 And items(i).Checked And curPosition > 0 Then DisplayTagInfo()
+    End Sub
+
+    Private Sub mnuToolsHexUtilities_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles mnuToolsHexUtilities.Click
+        HexUtilitiesSc.Show()
+        HexUtilitiesSc.BringToFront()
+    End Sub
+
+    Private Sub mnuToolsBlankSpace_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles mnuToolsBlankSpace.Click
+        BlankSpaceInjectSc.Show()
+        BlankSpaceInjectSc.BringToFront()
+    End Sub
+
+    ''' <summary>
+    ''' Closing a child window is cancelled, so its Closing handler only hides it; when the main
+    ''' window closes, nothing is cancelled and the program ends.
+    ''' </summary>
+    Public Function CloseingMDIForms(ByVal e As System.ComponentModel.CancelEventArgs)
+        e.Cancel = Not (TypeOf e Is FormClosingEventArgs AndAlso CType(e, FormClosingEventArgs).CloseReason = CloseReason.MdiFormClosing)
+    End Function
+
+    Public Function SpinnerOn()
+        MapSc.pbxSpinnerOff.Hide()
+        MapSc.pbxSpinnerOn.Show()
+    End Function
+
+    Public Function SpinnerOff()
+        MapSc.pbxSpinnerOn.Hide()
+        MapSc.pbxSpinnerOff.Show()
+    End Function
+
+    ''' <summary>
+    ''' The main menu and the Tags window are turned off while a long job runs.
+    ''' </summary>
+    Public Function DisableButtons()
+        mnuFile.Enabled = False
+        mnuWindows.Enabled = False
+        mnuTools.Enabled = False
+        TagsSc.gbxTagInfo.Enabled = False
+        TagsSc.treTagInfo.Enabled = False
+    End Function
+
+    Public Function EnableButtons()
+        mnuFile.Enabled = True
+        mnuWindows.Enabled = True
+        mnuTools.Enabled = True
+        TagsSc.gbxTagInfo.Enabled = True
+        TagsSc.treTagInfo.Enabled = True
+    End Function
+
+    Public Function tmpDisableButtons()
+        MapSc.gbxMapTools.Enabled = False
+        MapSc.gbxTagSearch.Enabled = False
+    End Function
+
+    Public Function tmpEnableButtons()
+        MapSc.gbxMapTools.Enabled = True
+        MapSc.gbxTagSearch.Enabled = True
+    End Function
+
+    ''' <summary>
+    ''' Picks a map with ofdOpen, or opens mapSelection again after DecompressMap has set
+    ''' reloaded, and shows it once LoadMap has loaded it.
+    ''' </summary>
+    Public Function OpenMap()
+        If reloaded Then
+            reloaded = False
+        Else
+            ofdOpen.Title = "Open Map"
+            ofdOpen.FileName = ""
+            ofdOpen.Filter = "Halo Map File (*.map)|*.map"
+            If ofdOpen.ShowDialog() = DialogResult.Cancel Then Exit Function
+            If ofdOpen.FileName = "" Then Exit Function
+            If HaloMap.mapLoaded Then CloseMap()
+            HaloMap.mapSelection = ofdOpen.FileName
+        End If
+        stbStatus.Text = "Status: Loading Map"
+        SpinnerOn()
+        HaloMap.LoadMap()
+        SpinnerOff()
+        stbStatus.Text = "Status:"
+        If Not HaloMap.mapLoaded Then Exit Function
+
+        Dim i, j As Integer
+        Dim classNode, tagNode As TreeNode
+        TagsSc.treTagInfo.BeginUpdate()
+        TagsSc.treTagInfo.Nodes.Clear()
+        DependencySc.cmbSwapTagClass.Items.Clear()
+        ' ExistingTags ends in the all-ÿ mark, which is no class of the map.
+        For i = 0 To UBound(HaloMap.ExistingTags) - 1
+            classNode = New TreeNode(HaloMap.ExistingTags(i) & " - " & GetTagDescription(HaloMap.ExistingTags(i)))
+            For j = 1 To HaloMap.tagCount
+                If HaloMap.tag(j).tagClass = HaloMap.ExistingTags(i) Then
+                    tagNode = New TreeNode(HaloMap.tag(j).filePath)
+                    tagNode.Tag = j
+                    classNode.Nodes.Add(tagNode)
+                End If
+            Next
+            TagsSc.treTagInfo.Nodes.Add(classNode)
+            DependencySc.cmbSwapTagClass.Items.Add(HaloMap.ExistingTags(i))
+        Next
+        TagsSc.treTagInfo.EndUpdate()
+
+        MapSc.lblInternalName.Text = HaloMap.mapName
+        MapSc.lblBuildString.Text = HaloMap.buildString.TrimEnd(Chr(0))
+        MapSc.lblDecompressedSize.Text = HaloMap.decompressSize
+        MapSc.lblPrimaryMagic.Text = "0x" & Hex(HaloMap.primaryMagic)
+        MapSc.lblSecondaryMagic.Text = "0x" & Hex(HaloMap.mapMagic)
+        MapSc.lblIndexOffset.Text = "0x" & Hex(HaloMap.indexOffset)
+        MapSc.lblNumOfTags.Text = HaloMap.tagCount
+        ' Only Halo 2 maps carry a signature.
+        If HaloMap.version = 8 Then MapSc.lblSig.Text = "0x" & Hex(HaloMap.encryptionSig)
+        t3hMagic = HaloMap.mapMagic
+        MapSc.butOpen.Hide()
+        MapSc.butClose.Show()
+        ReDim allTagsSelected(0)
+        allTagsSelectedPOS = 0
+        prevTagsSelectedPOS = 0
+        ReDim curOpenMeta(0)
+    End Function
+
+    ''' <summary>
+    ''' Selects and shows the tag node whose Tag is POS, so that DisplayTagInfo runs for it.
+    ''' </summary>
+    Public Function FindNodes(ByVal POS As Integer)
+        Dim classNode, tagNode As TreeNode
+        For Each classNode In TagsSc.treTagInfo.Nodes
+            For Each tagNode In classNode.Nodes
+                If tagNode.Tag = POS Then
+                    TagsSc.treTagInfo.SelectedNode = tagNode
+                    tagNode.EnsureVisible()
+                    Exit Function
+                End If
+            Next
+        Next
+    End Function
+
+    Public Function CloseMap()
+        TagsSc.treTagInfo.Nodes.Clear()
+        For Each box As Control In New Control() {TagsSc.txtIdentifier, TagsSc.txtTagOffset, TagsSc.lblTagNumber, TagsSc.lblMetaSize, TagsSc.cmbTagClass, TagsSc.cmbTagClass2, TagsSc.cmbTagClass3, TagsSc.txtFilePath, _
+                MapSc.lblInternalName, MapSc.lblBuildString, MapSc.lblDecompressedSize, MapSc.lblPrimaryMagic, MapSc.lblSecondaryMagic, MapSc.lblIndexOffset, MapSc.lblNumOfTags, MapSc.lblSig, _
+                DependencySc.cmbSwapTagClass, DependencySc.cmbSwapDependency, HexEditSc.rtbHex, HexEditSc.rtbUnicode, HexEditSc.lblOffsetInMap, HexEditSc.lblOffsetInMeta, TagEditSc.lblCurrentTag}
+            box.Text = ""
+        Next
+        TagsSc.lblPrevTag.Enabled = False
+        TagsSc.lblNextTag.Enabled = False
+        DependencySc.lstDependancyInfo.Items.Clear()
+        DependencySc.cmbSwapTagClass.Items.Clear()
+        DependencySc.cmbSwapDependency.Items.Clear()
+        TagEditSc.pnlTagEditor.Controls.Clear()
+        TagEditSc.lblNoPlugin.Text = "There is no plugin availabe for this tag"
+        RawDataSc.grpSoundEdit.Hide()
+        RawDataSc.gbxBitm.Hide()
+        RawDataSc.gbxModelEditor.Hide()
+        RawDataSc.treSoundChunks.Nodes.Clear()
+        RawDataSc.treBitmaps.Nodes.Clear()
+        RawDataSc.treModels.Nodes.Clear()
+        RawDataSc.pbxBitmPreview.Image = Nothing
+        RawDataSc.lblNoRawDataEditor.Show()
+        HaloMap = New HaloMap.HaloMapStructure
+        curPosition = 0
+        prevTagsSelectedPOS = 0
+        t3hMagic = Nothing
+        MapSc.butClose.Hide()
+        MapSc.butOpen.Show()
+    End Function
+#End Region
+
+#Region " Stubs "
+    Public DependType As Integer = 1
+    Public ClickSigFix As Boolean
+    Public ClickCompress As Boolean
+    Public SoundChunk As Integer
+    Public Function LoadPlugin(ByVal path As String)
+    End Function
+    Public Function ReadTagForPlugin()
+    End Function
+    Public Function LoadPluginUI()
+    End Function
+    Public Function LoadSound(ByVal index As Integer)
+    End Function
+    Public Function UpdateSoundGUI(ByVal all As Boolean)
+    End Function
+    Public Function SaveSoundChunk()
+    End Function
+    Public Sub SaveSound()
+    End Sub
+    Public Function SaveDependencyChanges()
+    End Function
+    Public Function FindTag()
+    End Function
+    Public Function FixT3hStupidSig()
+    End Function
+    Public Function Decompress()
+    End Function
+    Public Function Compress()
+    End Function
+    Public Function LoadPPFPatcher()
+    End Function
+    Public Function LoadPPFMaker()
+    End Function
+    Public Function MakePPF()
+    End Function
+    Public Function ApplyPPF()
+    End Function
+#End Region
+
 End Class

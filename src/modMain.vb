@@ -1,0 +1,42 @@
+Module modMain
+    Public MainSc As frmMain
+    Public MapSc As frmMap
+    Public TagsSc As frmTags
+    Public DependencySc As frmDependency
+    Public RawDataSc As frmRawData
+    Public HexEditSc As frmHexEditor
+    Public TagEditSc As frmTagEditor
+    Public HexUtilitiesSc As frmHexUtilities
+    Public BlankSpaceInjectSc As frmBlankSpaceInject
+    Public ApplyPPFSc As frmApplyPPF
+    Public MakePPFSc As frmMakePPF
+
+    Public Sub Main()
+        LoadForms()
+        Application.Run(MainSc)
+    End Sub
+
+    ''' <summary>
+    ''' Creates every window once and makes each an MDI child of the main window, so closing one
+    ''' only hides it and the menu brings the same instance back.
+    ''' </summary>
+    Public Sub LoadForms()
+        MainSc = New frmMain
+        MapSc = New frmMap
+        TagsSc = New frmTags
+        DependencySc = New frmDependency
+        RawDataSc = New frmRawData
+        HexEditSc = New frmHexEditor
+        TagEditSc = New frmTagEditor
+        HexUtilitiesSc = New frmHexUtilities
+        BlankSpaceInjectSc = New frmBlankSpaceInject
+        ApplyPPFSc = New frmApplyPPF
+        MakePPFSc = New frmMakePPF
+        For Each child As Form In New Form() {MapSc, TagsSc, DependencySc, RawDataSc, HexEditSc, TagEditSc, HexUtilitiesSc, BlankSpaceInjectSc, ApplyPPFSc, MakePPFSc}
+            child.MdiParent = MainSc
+        Next
+        MapSc.Show()
+        TagsSc.Show()
+    End Sub
+End Module
+

@@ -1,0 +1,81 @@
+Imports System.Reflection
+
+<Assembly: CollectionBehavior(DisableTestParallelization:=True)>
+
+''' <summary>
+''' Starts the program's windows once, as Sub Main does, and drives them for the tests.
+''' </summary>
+Public Module App
+    Public Dir As String = Path.Combine(Path.GetTempPath(), "h2edit-tests")
+
+    ''' <summary>
+    ''' Creates the windows once, and closes any map a test left open.
+    ''' </summary>
+    Public Function Main() As frmMain
+        If MainSc Is Nothing Then
+            modMain.LoadForms()
+            MainSc.Show()
+        End If
+        If MainSc.HaloMap.mapLoaded Then MainSc.CloseMap()
+        If Not Directory.Exists(Dir) Then Directory.CreateDirectory(Dir)
+        Return MainSc
+    End Function
+
+    Public Function TempFile(ByVal name As String) As String
+        Main()
+        Return Path.Combine(Dir, name)
+    End Function
+
+    ''' <summary>
+    ''' Opens a map as Open Map does once a file is picked.
+    ''' </summary>
+    Public Function Open(ByVal map As TestMap, Optional ByVal name As String = "test.map") As frmMain
+        Dim file As String = TempFile(name)
+        map.Write(file)
+        MainSc.HaloMap.mapSelection = file
+        MainSc.reloaded = True
+        MainSc.OpenMap()
+        Return MainSc
+    End Function
+
+    ''' <summary>
+    ''' Selects the tag with this index through the Tags window's tree.
+    ''' </summary>
+    Public Sub SelectTag(ByVal index As Integer)
+        MainSc.FindNodes(index)
+    End Sub
+
+    ''' <summary>
+    ''' Clicks a control as the user does, through its protected OnClick.
+    ''' </summary>
+    Public Sub InvokeClick(ByVal c As Control)
+        c.GetType().GetMethod("OnClick", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(c, New Object() {EventArgs.Empty})
+    End Sub
+
+    ''' <summary>
+    ''' Runs the action and answers each message box it shows; returns their texts.
+    ''' </summary>
+    Public Function Boxes(ByVal action As Action, Optional ByVal answer As DialogResult = DialogResult.OK) As List(Of String)
+        Dim texts As New List(Of String)
+        Dim timer As New Timer
+        timer.Interval = 50
+        AddHandler timer.Tick, Sub()
+                                   For Each f As Form In New List(Of Form)(Application.OpenForms.Cast(Of Form)())
+                                       If f.Modal Then
+                                           Dim field As FieldInfo = f.GetType().GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance)
+                                           texts.Add(IIf(field Is Nothing, f.Text, field.GetValue(f)))
+                                           f.DialogResult = answer
+                                           f.Close()
+                                       End If
+                                   Next
+                               End Sub
+        timer.Start()
+        Try
+            action()
+        Finally
+            timer.Stop()
+            timer.Dispose()
+        End Try
+        Return texts
+    End Function
+End Module

@@ -39,6 +39,9 @@ Partial Public Class frmMain
                 If x <> curBytes.Length - 1 Then
                     hexcount.Append(DisplayByte(curBytes(x)) & " ")
                     uniccount.Append(DisplayUnicode(curBytes(x)) & " ")
+                Else
+                    hexcount.Append(DisplayByte(curBytes(x)))
+                    uniccount.Append(DisplayUnicode(curBytes(x)))
                 End If
             End If
             count += 1
@@ -176,7 +179,9 @@ Partial Public Class frmMain
             ' The offset is read as hex, so "1F" is byte 31; text that is not hex makes CInt
             ' throw.
             Dim offsets As Integer = CInt("&h" & Offset)
-            If offsets > HexEditSc.rtbHex.TextLength Then
+            If offsets >= curBytes.Length Then
+                MsgBox("The offset is past the end of the meta", MsgBoxStyle.Information, "Goto Offset")
+                Exit Function
             End If
             ' A RichTextBox hides its selection by default while it lacks focus.
             HexEditSc.rtbHex.Focus()
@@ -187,7 +192,8 @@ Partial Public Class frmMain
         End If
 
         If MoveType = "Byte" Then
-
+            ' The number is a decimal byte count, selected as its hex offset is.
+            GotoOffset("Offset", Hex(CInt(Offset)))
         End If
         Exit Function
     End Function

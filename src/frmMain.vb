@@ -562,7 +562,6 @@ Partial Public Class frmMain
 #End Region
 
 #Region " Stubs "
-    Public DependType As Integer = 1
     Public ClickSigFix As Boolean
     Public ClickCompress As Boolean
     Public SoundChunk As Integer
@@ -580,10 +579,6 @@ Partial Public Class frmMain
     End Function
     Public Sub SaveSound()
     End Sub
-    Public Function SaveDependencyChanges()
-    End Function
-    Public Function FindTag()
-    End Function
     Public Function FixT3hStupidSig()
     End Function
     Public Function Decompress()
@@ -597,6 +592,75 @@ Partial Public Class frmMain
     Public Function MakePPF()
     End Function
     Public Function ApplyPPF()
+    End Function
+#End Region
+
+#Region " Search and Dependencies "
+    ' 1 dependencies, 2 lone IDs, 3 reflexives, as frmDependency's radio buttons set it.
+    Public DependType As Integer = 1
+
+    ''' <summary>
+    ''' Selects the first tag after the selected one, wrapping round, that matches the search box:
+    ''' File Path and Tag Class as text, Meta Identifier and Meta Offset as hex.
+    ''' </summary>
+    Public Function FindTag()
+        Dim search As String = MapSc.txtTagSearch.Text
+        If search = "" Then
+            MsgBox("You must enter something to search for", MsgBoxStyle.Information, "Tag Search")
+            Exit Function
+        End If
+        Dim i, tagIndex As Integer
+        Dim found As Boolean
+        For i = 1 To HaloMap.tagCount
+            tagIndex = (curPosition + i - 1) Mod HaloMap.tagCount + 1
+            If MapSc.radFilePath.Checked Then
+                found = InStr(HaloMap.tag(tagIndex).filePath, search, CompareMethod.Text) > 0
+            ElseIf MapSc.radTagClass.Checked Then
+                found = InStr(HaloMap.tag(tagIndex).tagClass, search, CompareMethod.Text) > 0
+            ElseIf MapSc.radMetaIdent.Checked Then
+                found = HaloMap.tag(tagIndex).identifier = Val("&H" & search)
+            Else
+                found = HaloMap.tag(tagIndex).metaOffset = Val("&H" & search)
+            End If
+            If found Then
+                FindNodes(tagIndex)
+                Exit Function
+            End If
+        Next
+        MsgBox("No tag matches " & search, MsgBoxStyle.Information, "Tag Search")
+    End Function
+
+    ''' <summary>
+    ''' Writes the tag chosen in the swap boxes over the selected dependency or lone ID. The
+    ''' item's Tag is the offset of the word before the identifier; a dependency's class is that
+    ''' word in Halo 2 maps and two words further back in the others. "Null" writes -1 for both.
+    ''' </summary>
+    Public Function SaveDependencyChanges()
+        Dim location As Long = DependencySc.lstDependancyInfo.FocusedItem.Tag
+        Dim fs As New IO.FileStream(HaloMap.mapSelection, IO.FileMode.Open)
+        Dim bw As New IO.BinaryWriter(fs)
+        Dim identifier As Integer = -1
+        If DependencySc.cmbSwapDependency.Text <> "Null" Then identifier = LocateByMoreStuff(DependencySc.cmbSwapTagClass.Text, DependencySc.cmbSwapDependency.Text)
+        Select Case DependType
+            Case 1
+                bw.BaseStream.Position = IIf(HaloMap.version = 8, location, location - 8)
+                ' The class is stored reversed, as LoadMap and ConvertToString read it.
+                If identifier = -1 Then
+                    bw.Write(-1)
+                Else
+                    bw.Write(StrReverse(DependencySc.cmbSwapTagClass.Text).ToCharArray)
+                End If
+                bw.BaseStream.Position = location + 4
+                bw.Write(identifier)
+            Case 2
+                bw.BaseStream.Position = location + 4
+                bw.Write(identifier)
+        End Select
+        bw.Close()
+        fs.Close()
+        ReadMeta()
+        PopulateDependencyList()
+        changesMade = True
     End Function
 #End Region
 

@@ -35,6 +35,12 @@ Module modMain
         For Each child As Form In New Form() {MapSc, TagsSc, DependencySc, RawDataSc, HexEditSc, TagEditSc, HexUtilitiesSc, BlankSpaceInjectSc, ApplyPPFSc, MakePPFSc}
             child.MdiParent = MainSc
         Next
+        ' Map Tools and Tags open side by side at the top left.
+        MapSc.StartPosition = FormStartPosition.Manual
+        MapSc.Location = New Point(0, 0)
+        TagsSc.StartPosition = FormStartPosition.Manual
+        TagsSc.Location = New Point(MapSc.Width, 0)
+        MapSc.butClose.Hide()
         MapSc.Show()
         TagsSc.Show()
     End Sub

@@ -17,6 +17,10 @@ Public Module App
             MainSc.Show()
         End If
         If MainSc.HaloMap.mapLoaded Then MainSc.CloseMap()
+        For Each item As MenuItem In New MenuItem() {MainSc.mnuWindowsDependency, MainSc.mnuWindowsTagEditor, MainSc.mnuWindowsRawData, MainSc.mnuWindowsHexEdit}
+            If item.Checked Then item.PerformClick()
+        Next
+        DependencySc.radDependencies.PerformClick()
         If Not Directory.Exists(Dir) Then Directory.CreateDirectory(Dir)
         Return MainSc
     End Function

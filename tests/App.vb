@@ -21,12 +21,11 @@ Public Module App
             If item.Checked Then item.PerformClick()
         Next
         DependencySc.radDependencies.PerformClick()
-        If Not Directory.Exists(Dir) Then Directory.CreateDirectory(Dir)
         Return MainSc
     End Function
 
     Public Function TempFile(ByVal name As String) As String
-        Main()
+        If Not Directory.Exists(Dir) Then Directory.CreateDirectory(Dir)
         Return Path.Combine(Dir, name)
     End Function
 
@@ -34,6 +33,7 @@ Public Module App
     ''' Opens a map as Open Map does once a file is picked.
     ''' </summary>
     Public Function Open(ByVal map As TestMap, Optional ByVal name As String = "test.map") As frmMain
+        Main()
         Dim file As String = TempFile(name)
         map.Write(file)
         MainSc.HaloMap.mapSelection = file
@@ -67,7 +67,7 @@ Public Module App
                                    For Each f As Form In New List(Of Form)(Application.OpenForms.Cast(Of Form)())
                                        If f.Modal Then
                                            Dim field As FieldInfo = f.GetType().GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance)
-                                           texts.Add(IIf(field Is Nothing, f.Text, field.GetValue(f)))
+                                           texts.Add(If(field Is Nothing, f.Text, field.GetValue(f)))
                                            f.DialogResult = answer
                                            f.Close()
                                        End If

@@ -100,6 +100,7 @@ Public Class MapTests
 
     <Fact>
     Public Sub AFileThatIsNotAMapIsRefused()
+        Main()
         Dim file As String = TempFile("notamap.map")
         IO.File.WriteAllText(file, "This is a text file and no map at all")
         MainSc.HaloMap.mapSelection = file

@@ -1,0 +1,151 @@
+Public Class BitmapTests
+    Private Shared Function Bytes(ParamArray values() As Integer) As Byte()
+        Return values.Select(Function(v) CByte(v)).ToArray()
+    End Function
+
+    ' A DXT1 block of red, blue and their mixes (indices 0 1 2 3 on each row), then one with
+    ' c0 <= c1: blue, red, their average and transparent black.
+    Private Shared ReadOnly Dxt1Block() As Byte = Bytes(&H0, &HF8, &H1F, &H0, &HE4, &HE4, &HE4, &HE4)
+    Private Shared ReadOnly Dxt1Transparent() As Byte = Bytes(&H1F, &H0, &H0, &HF8, &HE4, &HE4, &HE4, &HE4)
+    Private Shared ReadOnly Colours() As Color = {Color.FromArgb(255, 255, 0, 0), Color.FromArgb(255, 0, 0, 255), Color.FromArgb(255, 170, 0, 85), Color.FromArgb(255, 85, 0, 170)}
+
+    Private Shared Function Repeat(ByVal block() As Byte, ByVal count As Integer) As Byte()
+        Return Enumerable.Repeat(block, count).SelectMany(Function(b) b).ToArray()
+    End Function
+
+    ''' <summary>
+    ''' The texel's index in an 8x8 swizzled texture: bits taken in turn from x and y.
+    ''' </summary>
+    Private Shared Function Swizzled(ByVal x As Integer, ByVal y As Integer) As Integer
+        Return (x And 1) Or ((y And 1) << 1) Or ((x And 2) << 1) Or ((y And 2) << 2) Or ((x And 4) << 2) Or ((y And 4) << 3)
+    End Function
+
+    Public Shared Images As New List(Of Byte())
+
+    ''' <summary>
+    ''' A bitm tag whose image table lists 8x8 images of DXT1, DXT3, DXT5 and swizzled A8R8G8B8
+    ''' data, all in the map.
+    ''' </summary>
+    Public Shared Function BitmapMap() As TestMap
+        Dim map As New TestMap(8)
+        map.Add("weap", "objects\weapons\rifle\rifle", 16)
+        Dim bitm As TestTag = map.Add("bitm", "objects\weapons\rifle\bitmaps\rifle", 76 + 4 * 116)
+        Dim dxt3 As New List(Of Byte)
+        For k As Integer = 0 To 7
+            dxt3.Add(CByte((2 * k) Or ((2 * k + 1) << 4)))
+        Next
+        dxt3.AddRange(Dxt1Block)
+        Dim dxt5 As New List(Of Byte)(Bytes(255, 0))
+        Dim bits As Long
+        For i As Integer = 0 To 15
+            bits = bits Or (CLng(i Mod 8) << (3 * i))
+        Next
+        dxt5.AddRange(BitConverter.GetBytes(bits).Take(6))
+        dxt5.AddRange(Dxt1Block)
+        Dim argb(255) As Byte
+        For y As Integer = 0 To 7
+            For x As Integer = 0 To 7
+                Bytes(x * 16, y * 16, &H80, 255).CopyTo(argb, Swizzled(x, y) * 4)
+            Next
+        Next
+        Images.Clear()
+        Images.Add(Repeat(Dxt1Block, 3).Concat(Dxt1Transparent).ToArray())
+        Images.Add(Repeat(dxt3.ToArray(), 4))
+        Images.Add(Repeat(dxt5.ToArray(), 4))
+        Images.Add(argb)
+        Dim formats() As Integer = {14, 15, 16, 11}
+        bitm.Put(68, 4)
+        bitm.Put(72, bitm.Offset + 76 + TestMap.Magic)
+        For i As Integer = 0 To 3
+            Dim entry As Integer = 76 + 116 * i
+            TestMap.ClassBytes("mtib").CopyTo(bitm.Meta, entry)
+            BitConverter.GetBytes(CShort(8)).CopyTo(bitm.Meta, entry + 4)
+            BitConverter.GetBytes(CShort(8)).CopyTo(bitm.Meta, entry + 6)
+            BitConverter.GetBytes(CShort(formats(i))).CopyTo(bitm.Meta, entry + 12)
+            bitm.Put(entry + 28, map.AddRaw(Images(i)))
+            For v As Integer = 1 To 5
+                bitm.Put(entry + 28 + 4 * v, -1)
+            Next
+            bitm.Put(entry + 52, Images(i).Length)
+        Next
+        Return map
+    End Function
+
+    Private Function Preview(ByVal image As Integer) As Bitmap
+        RawDataSc.treBitmaps.SelectedNode = RawDataSc.treBitmaps.Nodes(image - 1)
+        Return RawDataSc.pbxBitmPreview.Image
+    End Function
+
+    Private Sub OpenBitmap()
+        Open(BitmapMap())
+        MainSc.mnuWindowsRawData.PerformClick()
+        SelectTag(2)
+    End Sub
+
+    <Fact>
+    Public Sub TheImagesAreListedWithTheirSizeAndFormat()
+        OpenBitmap()
+        Assert.Equal(New String() {"Image1 (8x8)", "Image2 (8x8)", "Image3 (8x8)", "Image4 (8x8)"}, RawDataSc.treBitmaps.Nodes.Cast(Of TreeNode).Select(Function(n) n.Text).ToArray())
+        Assert.Equal("4", RawDataSc.lblImageCount.Text)
+        Assert.Equal("DXT1", RawDataSc.lblBitmFormat.Text)
+        Assert.Equal("Internal", RawDataSc.lblBitmLocation.Text)
+        Assert.Equal("32", RawDataSc.lblbitmSize.Text)
+        Assert.Equal("0x" & Hex(TestMap.RawStart), RawDataSc.lblBitmOffset.Text)
+    End Sub
+
+    <Fact>
+    Public Sub TheImagesPreviewAsThePixelsWritten()
+        OpenBitmap()
+        Dim b As Bitmap = Preview(1)
+        For x As Integer = 0 To 3
+            Assert.Equal(Colours(x).ToArgb(), b.GetPixel(x, 2).ToArgb())
+            Assert.Equal(Colours(x).ToArgb(), b.GetPixel(x + 4, 1).ToArgb())
+        Next
+        Assert.Equal(Color.FromArgb(255, 0, 0, 255).ToArgb(), b.GetPixel(4, 5).ToArgb())
+        Assert.Equal(Color.FromArgb(255, 127, 0, 127).ToArgb(), b.GetPixel(6, 5).ToArgb())
+        Assert.Equal(0, b.GetPixel(7, 5).ToArgb())
+
+        b = Preview(2)
+        Assert.Equal(Color.FromArgb(6 * 17, 170, 0, 85).ToArgb(), b.GetPixel(2, 1).ToArgb())
+        Assert.Equal(Color.FromArgb(15 * 17, 85, 0, 170).ToArgb(), b.GetPixel(7, 7).ToArgb())
+
+        b = Preview(3)
+        Dim levels() As Integer = {255, 0, 218, 182, 145, 109, 72, 36}
+        For i As Integer = 0 To 15
+            Assert.Equal(levels(i Mod 8), CInt(b.GetPixel(i Mod 4, i \ 4).A))
+        Next
+
+        b = Preview(4)
+        For y As Integer = 0 To 7
+            For x As Integer = 0 To 7
+                Assert.Equal(Color.FromArgb(255, &H80, y * 16, x * 16).ToArgb(), b.GetPixel(x, y).ToArgb())
+            Next
+        Next
+    End Sub
+
+    Private Function Dds(ByVal image As Integer, ByVal format As Short) As BinaryReader
+        Dim header As New frmMain.DDS_HEADER_STRUCTURE
+        Dim info As frmMain.BITM_HEADER_STRUCT = MainSc.bitm.bitmInfo(image)
+        info.Format = format
+        header.generate(info)
+        Dim file As New MemoryStream
+        Dim w As New BinaryWriter(file)
+        header.writeStruct(w)
+        w.Write(Images(image - 1))
+        file.Position = 0
+        Return New BinaryReader(file)
+    End Function
+
+    <Fact>
+    Public Sub AnExtractedDdsInjectsAgainAndLeavesTheMapAsItWas()
+        OpenBitmap()
+        Dim before() As Byte = File.ReadAllBytes(MainSc.HaloMap.mapSelection)
+        For image As Integer = 1 To 3
+            Preview(image)
+            Assert.Equal("Done injecting bitmap", MainSc.InjectDDS(Dds(image, MainSc.bitm.bitmInfo(image).Format), image))
+            Assert.Equal(before, File.ReadAllBytes(MainSc.HaloMap.mapSelection))
+        Next
+        Assert.Equal("Bitmap being injected must be DXT1." & vbCrLf, MainSc.InjectDDS(Dds(2, 14), 2))
+        Assert.Equal(before, File.ReadAllBytes(MainSc.HaloMap.mapSelection))
+    End Sub
+End Class

@@ -309,7 +309,7 @@ Partial Public Class frmMain
             RawDataSc.grpSoundEdit.Hide()
             RawDataSc.gbxBitm.Hide()
             RawDataSc.gbxModelEditor.Hide()
-            If HaloMap.tag(POS).tagClass = "snd!" Then
+            If HaloMap.tag(POS).tagClass = "snd!" And HaloMap.version = 8 Then
                 RawDataSc.BringToFront()
                 RawDataSc.Size = New Size(328, 368)
                 RawDataSc.lblNoRawDataEditor.Hide()

@@ -541,6 +541,7 @@ Partial Public Class frmMain
             Throw New EndOfStreamException("The model table lies outside the map file.")
         End If
         BR.BaseStream.Position = mode.modelFirstOffset + 52
+        RawDataSc.treModels.Nodes.Clear()
         ReDim mode.modelInfo(mode.modelCount)
         Dim i As Integer
         For i = 1 To mode.modelCount

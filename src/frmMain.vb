@@ -564,21 +564,12 @@ Partial Public Class frmMain
 #Region " Stubs "
     Public ClickSigFix As Boolean
     Public ClickCompress As Boolean
-    Public SoundChunk As Integer
     Public Function LoadPlugin(ByVal path As String)
     End Function
     Public Function ReadTagForPlugin()
     End Function
     Public Function LoadPluginUI()
     End Function
-    Public Function LoadSound(ByVal index As Integer)
-    End Function
-    Public Function UpdateSoundGUI(ByVal all As Boolean)
-    End Function
-    Public Function SaveSoundChunk()
-    End Function
-    Public Sub SaveSound()
-    End Sub
     Public Function FixT3hStupidSig()
     End Function
     Public Function Decompress()
@@ -661,6 +652,112 @@ Partial Public Class frmMain
         ReadMeta()
         PopulateDependencyList()
         changesMade = True
+    End Function
+#End Region
+
+#Region " Sound "
+    Public SoundChunk As Integer
+
+    ''' <summary>
+    ''' Reads the Halo 2 sound tag at index, then finds its chunks through the map's ugh! tag: the
+    ''' tag's pitch range gives the permutation, and the permutation gives its chunks.
+    ''' </summary>
+    Public Function LoadSound(ByVal index As Integer)
+        Dim fs As New IO.FileStream(HaloMap.mapSelection, IO.FileMode.Open)
+        Dim br As New IO.BinaryReader(fs)
+        Dim i, gestalt As Integer
+        br.BaseStream.Position = HaloMap.tag(index).metaOffset
+        With Sound
+            .Unknown1 = br.ReadInt32
+            .Channels = br.ReadByte
+            .Format1 = br.ReadByte
+            .Format2 = br.ReadByte
+            .Zero = br.ReadByte
+            .Index = br.ReadInt16
+            .Chunks = br.ReadByte
+            .Unknown2 = br.ReadByte
+            .Unknown3 = br.ReadInt32
+            .Unknown4 = br.ReadInt32
+        End With
+        For i = 1 To HaloMap.tagCount
+            If HaloMap.tag(i).tagClass = "ugh!" Then gestalt = i
+        Next
+        ' The 5th reflexive holds the pitch ranges, the 6th the permutations, the 9th the chunks.
+        br.BaseStream.Position = ReflexiveBlock(br, gestalt, &H20, 12, Sound.Index) + 8
+        Sound.Coconuts.FifthIndex = br.ReadInt16
+        Sound.Coconuts.FifthChunks = br.ReadInt16
+        br.BaseStream.Position = ReflexiveBlock(br, gestalt, &H28, 16, Sound.Coconuts.FifthIndex) + 12
+        Sound.Coconuts.SixthIndex = br.ReadInt16
+        Sound.Coconuts.SixthChunks = br.ReadInt16
+
+        With Sound.Information
+            .Channels = Sound.Channels + 1
+            .Format = Choose(Sound.Format1 + 1, "PCM (big-endian)", "Xbox ADPCM", "IMA ADPCM", "PCM (little-endian)", "WMA")
+            ReDim .Offset(Sound.Coconuts.SixthChunks - 1)
+            ReDim .Size(Sound.Coconuts.SixthChunks - 1)
+            .CombinedSize = 0
+            For i = 0 To Sound.Coconuts.SixthChunks - 1
+                br.BaseStream.Position = ReflexiveBlock(br, gestalt, &H40, 12, Sound.Coconuts.SixthIndex + i)
+                .Offset(i) = br.ReadInt32
+                .Size(i) = br.ReadInt32 And &HFFFFFF
+                .CombinedSize += .Size(i)
+            Next
+            ' The top two bits of an offset name the map that holds the chunk.
+            .Map = Choose((Unsigned(.Offset(0)) >> 30) + 1, "Internal", "mainmenu.map", "shared.map", "single_player_shared.map")
+            For i = 0 To Sound.Coconuts.SixthChunks - 1
+                .Offset(i) = .Offset(i) And &H3FFFFFFF
+            Next
+        End With
+        br.Close()
+        fs.Close()
+        SoundChunk = 0
+        UpdateSoundGUI(True)
+    End Function
+
+    ''' <summary>
+    ''' The file offset of block number block of the reflexive at offset at of a tag's meta.
+    ''' </summary>
+    Private Function ReflexiveBlock(ByVal br As IO.BinaryReader, ByVal tagIndex As Integer, ByVal at As Integer, ByVal size As Integer, ByVal block As Integer) As Long
+        br.BaseStream.Position = HaloMap.tag(tagIndex).metaOffset + at + 4
+        Return br.ReadInt32 - HaloMap.mapMagic + block * size
+    End Function
+
+    ''' <summary>
+    ''' With all set, lists the chunks and the sound's details; either way shows chunk SoundChunk.
+    ''' </summary>
+    Public Function UpdateSoundGUI(ByVal all As Boolean)
+        If all Then
+            RawDataSc.treSoundChunks.Nodes.Clear()
+            For i As Integer = 0 To Sound.Coconuts.SixthChunks - 1
+                Dim chunkNode As New TreeNode("Chunk" & i + 1)
+                chunkNode.Tag = i
+                RawDataSc.treSoundChunks.Nodes.Add(chunkNode)
+            Next
+            RawDataSc.lblSoundChannels.Text = Sound.Information.Channels
+            RawDataSc.lblSoundFormat.Text = Sound.Information.Format
+            RawDataSc.lblCombinedSize.Text = Sound.Information.CombinedSize
+            RawDataSc.lblSoundMap.Text = Sound.Information.Map
+        End If
+        RawDataSc.lblSoundSize.Text = Sound.Information.Size(SoundChunk)
+        RawDataSc.lblSoundOffset.Text = "0x" & Hex(Sound.Information.Offset(SoundChunk))
+    End Function
+
+    Public Function SaveSoundChunk()
+        Dim file As String = AskForWave("Extract Chunk")
+        If file <> "" Then SaveChunk(file, SoundChunk, RawDataSc.chkAttachHeader.Checked)
+    End Function
+
+    Public Sub SaveSound()
+        Dim file As String = AskForWave("Save Sound")
+        If file <> "" Then SaveSound(file, RawDataSc.chkAttachHeader.Checked)
+    End Sub
+
+    Private Function AskForWave(ByVal title As String) As String
+        ofdSave.Title = title
+        ofdSave.FileName = HaloMap.tag(POS).filePath.Substring(HaloMap.tag(POS).filePath.LastIndexOf("\") + 1) & ".wav"
+        ofdSave.Filter = "Wave File (*.wav)|*.wav"
+        If ofdSave.ShowDialog() = DialogResult.Cancel Then Return ""
+        Return ofdSave.FileName
     End Function
 #End Region
 

@@ -564,12 +564,6 @@ Partial Public Class frmMain
 #Region " Stubs "
     Public ClickSigFix As Boolean
     Public ClickCompress As Boolean
-    Public Function LoadPlugin(ByVal path As String)
-    End Function
-    Public Function ReadTagForPlugin()
-    End Function
-    Public Function LoadPluginUI()
-    End Function
     Public Function FixT3hStupidSig()
     End Function
     Public Function Decompress()
@@ -758,6 +752,95 @@ Partial Public Class frmMain
         ofdSave.Filter = "Wave File (*.wav)|*.wav"
         If ofdSave.ShowDialog() = DialogResult.Cancel Then Return ""
         Return ofdSave.FileName
+    End Function
+#End Region
+
+#Region " Tag Editor "
+    Public Plugin As TAG_STRUCT
+
+    ''' <summary>
+    ''' Reads a plugin: a root element with the tag's name and size, a value element for each
+    ''' field (name, hex offset, type, a String's count of characters) and its option elements.
+    ''' </summary>
+    Public Function LoadPlugin(ByVal path As String)
+        Dim xmlDoc As New Xml.XmlDocument
+        xmlDoc.Load(path)
+        Plugin.name = xmlDoc.DocumentElement.GetAttribute("name")
+        Plugin.size = HexToDec(xmlDoc.DocumentElement.GetAttribute("size"))
+        Dim nodes As Xml.XmlNodeList = xmlDoc.DocumentElement.SelectNodes("value")
+        Dim options As Xml.XmlNodeList
+        ReDim Plugin.values(nodes.Count - 1)
+        For i As Integer = 0 To nodes.Count - 1
+            With Plugin.values(i)
+                .name = nodes(i).Attributes("name").Value
+                .offset = HexToDec(nodes(i).Attributes("offset").Value)
+                .type = nodes(i).Attributes("type").Value
+                If .type = "String" Then .count = CInt(nodes(i).Attributes("count").Value)
+                options = nodes(i).SelectNodes("option")
+                ReDim .offset_options(options.Count - 1)
+                For j As Integer = 0 To options.Count - 1
+                    .offset_options(j).op_value = CInt(options(j).Attributes("value").Value)
+                    .offset_options(j).op_name = options(j).Attributes("name").Value
+                Next
+            End With
+        Next
+    End Function
+
+    ''' <summary>
+    ''' Reads each value's data from the selected tag's meta, which ReadMeta has just read.
+    ''' </summary>
+    Public Function ReadTagForPlugin()
+        For i As Integer = 0 To Plugin.values.Length - 1
+            With Plugin.values(i)
+                Select Case .type
+                    Case "Byte"
+                        .data = curBytes(.offset)
+                    Case "Int16"
+                        .data = BitConverter.ToInt16(curBytes, .offset)
+                    Case "Int32"
+                        .data = BitConverter.ToInt32(curBytes, .offset)
+                    Case "Single"
+                        .data = BitConverter.ToSingle(curBytes, .offset)
+                    Case "String"
+                        .data = System.Text.Encoding.ASCII.GetString(curBytes, .offset, .count).TrimEnd(Chr(0))
+                End Select
+            End With
+        Next
+    End Function
+
+    ''' <summary>
+    ''' Shows a label and the data of each value, or a drop-down of its option names, and sizes
+    ''' the window to fit them.
+    ''' </summary>
+    Public Function LoadPluginUI()
+        Dim y As Integer = 0
+        Dim box As Control
+        For i As Integer = 0 To Plugin.values.Length - 1
+            Dim name As New Label
+            name.Text = Plugin.values(i).name
+            name.Location = New Point(8, y + 4)
+            name.Size = New Size(136, 16)
+            TagEditSc.pnlTagEditor.Controls.Add(name)
+            If Plugin.values(i).offset_options.Length > 0 Then
+                Dim options As New ComboBox
+                options.DropDownStyle = ComboBoxStyle.DropDownList
+                For Each o As OFFSET_OPTIONS In Plugin.values(i).offset_options
+                    options.Items.Add(o.op_name)
+                    If o.op_value = Plugin.values(i).data Then options.SelectedIndex = options.Items.Count - 1
+                Next
+                box = options
+            Else
+                box = New TextBox
+                box.Text = Plugin.values(i).data
+            End If
+            box.Location = New Point(144, y)
+            box.Size = New Size(136, 20)
+            TagEditSc.pnlTagEditor.Controls.Add(box)
+            y += 24
+        Next
+        TagEditSc.ClientSize = New Size(288, TagEditSc.pnlTagEditor.Top + y + 8)
+        LastPluginWidth = TagEditSc.Width
+        LastPluginHeight = TagEditSc.Height
     End Function
 #End Region
 

@@ -15,6 +15,13 @@ Public Module App
         If MainSc Is Nothing Then
             modMain.LoadForms()
             MainSc.Show()
+            ' The program reads its plugins beside the running executable, which under the test
+            ' runner is the test host: the build's copy goes there.
+            Dim plugins As String = Path.Combine(Application.StartupPath, "Plugins", "Halo2")
+            Directory.CreateDirectory(plugins)
+            For Each plugin As String In Directory.GetFiles(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "Plugins", "Halo2"))
+                File.Copy(plugin, Path.Combine(plugins, Path.GetFileName(plugin)), True)
+            Next
         End If
         If MainSc.HaloMap.mapLoaded Then MainSc.CloseMap()
         For Each item As MenuItem In New MenuItem() {MainSc.mnuWindowsDependency, MainSc.mnuWindowsTagEditor, MainSc.mnuWindowsRawData, MainSc.mnuWindowsHexEdit}

@@ -461,13 +461,10 @@ Partial Public Class frmMain
         If reloaded Then
             reloaded = False
         Else
-            ofdOpen.Title = "Open Map"
-            ofdOpen.FileName = ""
-            ofdOpen.Filter = "Halo Map File (*.map)|*.map"
-            If ofdOpen.ShowDialog() = DialogResult.Cancel Then Exit Function
-            If ofdOpen.FileName = "" Then Exit Function
+            Dim map As String = PickMap("Open Map")
+            If map = "" Then Exit Function
             If HaloMap.mapLoaded Then CloseMap()
-            HaloMap.mapSelection = ofdOpen.FileName
+            HaloMap.mapSelection = map
         End If
         stbStatus.Text = "Status: Loading Map"
         SpinnerOn()
@@ -531,6 +528,9 @@ Partial Public Class frmMain
     End Function
 
     Public Function CloseMap()
+        ' A changed Halo 2 map gets its signature fixed, quietly, before it closes.
+        If changesMade And HaloMap.version = 8 Then FixT3hStupidSig()
+        changesMade = False
         TagsSc.treTagInfo.Nodes.Clear()
         For Each box As Control In New Control() {TagsSc.txtIdentifier, TagsSc.txtTagOffset, TagsSc.lblTagNumber, TagsSc.lblMetaSize, TagsSc.cmbTagClass, TagsSc.cmbTagClass2, TagsSc.cmbTagClass3, TagsSc.txtFilePath, _
                 MapSc.lblInternalName, MapSc.lblBuildString, MapSc.lblDecompressedSize, MapSc.lblPrimaryMagic, MapSc.lblSecondaryMagic, MapSc.lblIndexOffset, MapSc.lblNumOfTags, MapSc.lblSig, _
@@ -562,14 +562,6 @@ Partial Public Class frmMain
 #End Region
 
 #Region " Stubs "
-    Public ClickSigFix As Boolean
-    Public ClickCompress As Boolean
-    Public Function FixT3hStupidSig()
-    End Function
-    Public Function Decompress()
-    End Function
-    Public Function Compress()
-    End Function
     Public Function LoadPPFPatcher()
     End Function
     Public Function LoadPPFMaker()
@@ -841,6 +833,69 @@ Partial Public Class frmMain
         TagEditSc.ClientSize = New Size(288, TagEditSc.pnlTagEditor.Top + y + 8)
         LastPluginWidth = TagEditSc.Width
         LastPluginHeight = TagEditSc.Height
+    End Function
+#End Region
+
+#Region " Signature and Compression "
+    Public ClickSigFix As Boolean
+    Public ClickCompress As Boolean
+
+    ''' <summary>
+    ''' Writes the XOR of every Int32 from byte 2048 to the end of the loaded Halo 2 map as its
+    ''' signature at 720. It says so only when Fix Encryption has set ClickSigFix.
+    ''' </summary>
+    Public Function FixT3hStupidSig()
+        If Not HaloMap.mapLoaded Or HaloMap.version <> 8 Then
+            MsgBox("You must open a Halo 2 map to fix its signature", MsgBoxStyle.Information, "Fix Encryption")
+            ClickSigFix = False
+            Exit Function
+        End If
+        Dim fs As New IO.FileStream(HaloMap.mapSelection, IO.FileMode.Open)
+        Dim buffer(1048575) As Byte
+        Dim count, i, sig As Integer
+        fs.Position = 2048
+        Do
+            count = fs.Read(buffer, 0, buffer.Length)
+            For i = 0 To count - 4 Step 4
+                sig = sig Xor BitConverter.ToInt32(buffer, i)
+            Next
+        Loop While count > 0
+        fs.Position = 720
+        fs.Write(BitConverter.GetBytes(sig), 0, 4)
+        fs.Close()
+        HaloMap.encryptionSig = sig
+        MapSc.lblSig.Text = "0x" & Hex(sig)
+        If ClickSigFix Then
+            MsgBox("The signature is fixed", MsgBoxStyle.Information, "Fix Encryption")
+            ClickSigFix = False
+        End If
+    End Function
+
+    ''' <summary>
+    ''' ClickCompress makes DecompressMap say when it is done instead of opening the map.
+    ''' </summary>
+    Public Function Decompress()
+        Dim map As String = PickMap("Decompress Map")
+        If map = "" Then Exit Function
+        ClickCompress = True
+        HaloMap.DecompressMap(map)
+        ClickCompress = False
+    End Function
+
+    Public Function Compress()
+        Dim map As String = PickMap("Compress Map")
+        If map <> "" Then HaloMap.CompressMap(map)
+    End Function
+
+    ''' <summary>
+    ''' Asks for a *.map with ofdOpen; an empty string when cancelled.
+    ''' </summary>
+    Private Function PickMap(ByVal title As String) As String
+        ofdOpen.Title = title
+        ofdOpen.FileName = ""
+        ofdOpen.Filter = "Halo Map File (*.map)|*.map"
+        If ofdOpen.ShowDialog() = DialogResult.Cancel Then Return ""
+        Return ofdOpen.FileName
     End Function
 #End Region
 

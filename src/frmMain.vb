@@ -561,17 +561,6 @@ Partial Public Class frmMain
     End Function
 #End Region
 
-#Region " Stubs "
-    Public Function LoadPPFPatcher()
-    End Function
-    Public Function LoadPPFMaker()
-    End Function
-    Public Function MakePPF()
-    End Function
-    Public Function ApplyPPF()
-    End Function
-#End Region
-
 #Region " Search and Dependencies "
     ' 1 dependencies, 2 lone IDs, 3 reflexives, as frmDependency's radio buttons set it.
     Public DependType As Integer = 1
@@ -896,6 +885,113 @@ Partial Public Class frmMain
         ofdOpen.Filter = "Halo Map File (*.map)|*.map"
         If ofdOpen.ShowDialog() = DialogResult.Cancel Then Return ""
         Return ofdOpen.FileName
+    End Function
+#End Region
+
+#Region " PPF Patches "
+    Public Function LoadPPFMaker()
+        MakePPFSc.Show()
+        MakePPFSc.BringToFront()
+    End Function
+
+    Public Function LoadPPFPatcher()
+        ApplyPPFSc.Show()
+        ApplyPPFSc.BringToFront()
+    End Function
+
+    ''' <summary>
+    ''' Writes the bytes that differ between the original and the modded map as a PPF3 patch, with
+    ''' no check block and no undo data: "PPF30", method 2, the 50-byte description, four zero
+    ''' bytes, then records of an Int64 offset, a length of up to 255 and the new bytes.
+    ''' </summary>
+    Public Function MakePPF()
+        Dim original As New IO.FileStream(MakePPFSc.txtOriginalMap.Text, IO.FileMode.Open, IO.FileAccess.Read)
+        Dim modded As New IO.FileStream(MakePPFSc.txtModdedMap.Text, IO.FileMode.Open, IO.FileAccess.Read)
+        If original.Length <> modded.Length Then
+            original.Close()
+            modded.Close()
+            MsgBox("The original and the modded map must be the same size", MsgBoxStyle.Information, "Make PPF Patch")
+            Exit Function
+        End If
+        Dim bw As New IO.BinaryWriter(New IO.FileStream(MakePPFSc.txtPPFPatch.Text, IO.FileMode.Create))
+        bw.Write(System.Text.Encoding.ASCII.GetBytes("PPF30"))
+        bw.Write(CByte(2))
+        bw.Write(System.Text.Encoding.ASCII.GetBytes(MakePPFSc.txtPatchDescription.Text.PadRight(50).Substring(0, 50)))
+        bw.Write(0)
+        Dim a(65535), b(65535) As Byte
+        Dim run As New List(Of Byte)
+        Dim position, runStart As Long
+        Dim count, i As Integer
+        Do
+            count = original.Read(a, 0, a.Length)
+            modded.Read(b, 0, b.Length)
+            For i = 0 To count - 1
+                ' A run of changed bytes ends at an equal byte or at 255 bytes.
+                If a(i) <> b(i) Then
+                    If run.Count = 0 Then runStart = position + i
+                    run.Add(b(i))
+                End If
+                If run.Count > 0 And (a(i) = b(i) Or run.Count = 255) Then
+                    WritePPFRecord(bw, runStart, run)
+                End If
+            Next
+            position += count
+        Loop While count > 0
+        If run.Count > 0 Then WritePPFRecord(bw, runStart, run)
+        bw.Close()
+        original.Close()
+        modded.Close()
+        MsgBox("Done making patch", MsgBoxStyle.Information, "Make PPF Patch")
+    End Function
+
+    Private Sub WritePPFRecord(ByVal bw As IO.BinaryWriter, ByVal offset As Long, ByVal data As List(Of Byte))
+        bw.Write(offset)
+        bw.Write(CByte(data.Count))
+        bw.Write(data.ToArray())
+        data.Clear()
+    End Sub
+
+    ''' <summary>
+    ''' Applies a PPF1, PPF2 or PPF3 patch to the map. PPF1 records (Int32 offset, length, data)
+    ''' start at 56, PPF2 records at 1084 after the original size and the check block; PPF3
+    ''' records (Int64 offset) start at 60, or 1084 with a check block, and carry undo bytes when
+    ''' the undo flag is set. A file_id.diz block ends the records.
+    ''' </summary>
+    Public Function ApplyPPF()
+        Dim patch() As Byte = IO.File.ReadAllBytes(ApplyPPFSc.txtPPFPatch.Text)
+        Dim version As String = ""
+        If patch.Length >= 60 Then version = System.Text.Encoding.ASCII.GetString(patch, 0, 4)
+        If version <> "PPF1" And version <> "PPF2" And version <> "PPF3" Then
+            MsgBox("This is not a PPF patch", MsgBoxStyle.Information, "Apply PPF Patch")
+            Exit Function
+        End If
+        Dim pos As Integer = 56
+        Dim undo As Boolean
+        Dim offset As Long
+        Dim length As Integer
+        If version = "PPF2" Then pos = 1084
+        If version = "PPF3" Then
+            pos = IIf(patch(57) = 1, 1084, 60)
+            undo = patch(58) = 1
+        End If
+        Dim map As New IO.FileStream(ApplyPPFSc.txtOriginalMap.Text, IO.FileMode.Open)
+        Do While pos < patch.Length
+            If System.Text.Encoding.ASCII.GetString(patch, pos, Math.Min(18, patch.Length - pos)) = "@BEGIN_FILE_ID.DIZ" Then Exit Do
+            If version = "PPF3" Then
+                offset = BitConverter.ToInt64(patch, pos)
+                pos += 8
+            Else
+                offset = BitConverter.ToUInt32(patch, pos)
+                pos += 4
+            End If
+            length = patch(pos)
+            map.Position = offset
+            map.Write(patch, pos + 1, length)
+            pos += 1 + length
+            If undo Then pos += length
+        Loop
+        map.Close()
+        MsgBox("Done applying patch", MsgBoxStyle.Information, "Apply PPF Patch")
     End Function
 #End Region
 

@@ -406,12 +406,22 @@ Partial Public Class frmMain
         BlankSpaceInjectSc.BringToFront()
     End Sub
 
+    Private closingMain As Boolean
+
+    ''' <summary>
+    ''' WM_CLOSE reaches the main window before its children's Closing handlers run.
+    ''' </summary>
+    Protected Overrides Sub WndProc(ByRef m As Message)
+        If m.Msg = &H10 Then closingMain = True
+        MyBase.WndProc(m)
+    End Sub
+
     ''' <summary>
     ''' Closing a child window is cancelled, so its Closing handler only hides it; when the main
     ''' window closes, nothing is cancelled and the program ends.
     ''' </summary>
     Public Function CloseingMDIForms(ByVal e As System.ComponentModel.CancelEventArgs)
-        e.Cancel = Not (TypeOf e Is FormClosingEventArgs AndAlso CType(e, FormClosingEventArgs).CloseReason = CloseReason.MdiFormClosing)
+        e.Cancel = Not closingMain
     End Function
 
     Public Function SpinnerOn()

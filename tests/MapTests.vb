@@ -111,4 +111,17 @@ Public Class MapTests
         Assert.Equal(0, TagsSc.treTagInfo.Nodes.Count)
         Assert.True(MapSc.butOpen.Visible)
     End Sub
+
+    <Fact>
+    Public Sub ClosingAWindowHidesItAndTheMenuBringsItBack()
+        Main()
+        MainSc.mnuWindowsDependency.PerformClick()
+        Dim window As frmDependency = DependencySc
+        Assert.True(window.Visible And MainSc.DependencyScEnabled)
+        window.Close()
+        Assert.False(window.Visible Or MainSc.mnuWindowsDependency.Checked)
+        MainSc.mnuWindowsDependency.PerformClick()
+        Assert.True(window.Visible And Not window.IsDisposed)
+        Assert.Same(window, DependencySc)
+    End Sub
 End Class

@@ -1,20 +1,8 @@
 Public Class DependencyTests
     Private map As TestMap
 
-    ''' <summary>
-    ''' A weapon whose meta holds a dependency on a bitmap at 8, a lone ID of a projectile at 20
-    ''' and a reflexive at 32.
-    ''' </summary>
     Private Function Weapon(ByVal version As Integer) As TestMap
-        map = New TestMap(version)
-        Dim weap As TestTag = map.Add("weap", "objects\weapons\rifle\rifle", 64)
-        Dim rifle As TestTag = map.Add("bitm", "objects\weapons\rifle\bitmaps\rifle", 32)
-        map.Add("bitm", "objects\weapons\pistol\bitmaps\pistol", 32)
-        Dim bullet As TestTag = map.Add("proj", "objects\weapons\rifle\bullet", 32)
-        map.Add("proj", "objects\weapons\rocket\rocket", 32)
-        weap.PutDependency(8, rifle)
-        If version = 8 Then weap.Put(28, bullet.ID)
-        weap.PutReflexive(40, 1, 48)
+        map = MetaTests.Weapon(0, 64, version)
         Return map
     End Function
 
@@ -51,7 +39,7 @@ Public Class DependencyTests
         SelectTag(1)
         Assert.Equal(New String() {"bitm - objects\weapons\rifle\bitmaps\rifle"}, Items())
         Dim maps As Byte()() = Swap(0, "objects\weapons\pistol\bitmaps\pistol")
-        AssertChanged(maps, map.Tags(0).Offset + 12, BitConverter.GetBytes(map.Tags(2).ID))
+        AssertChanged(maps, map.Tags(0).Offset + 12, BitConverter.GetBytes(map.Tags(3).ID))
         Assert.Equal(New String() {"bitm - objects\weapons\pistol\bitmaps\pistol"}, Items())
         Assert.True(MainSc.changesMade)
 

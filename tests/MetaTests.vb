@@ -2,11 +2,12 @@ Imports System.Xml
 
 Public Class MetaTests
     ''' <summary>
-    ''' A weapon (tag first + 1) with a reflexive at 40, a dependency at 8 and a lone ID at 28; with
-    ''' first > 0, other tags come before it, so its offset and the identifiers differ.
+    ''' A weapon (tag first + 1) with a reflexive at 40, a dependency on a bitmap at 8 and a lone ID
+    ''' of a projectile at 28; with first > 0, other tags come before it, so its offset and the
+    ''' identifiers differ. A second bitmap and projectile are there to swap to.
     ''' </summary>
-    Public Shared Function Weapon(ByVal first As Integer, Optional ByVal size As Integer = 64) As TestMap
-        Dim map As New TestMap(8)
+    Public Shared Function Weapon(ByVal first As Integer, Optional ByVal size As Integer = 64, Optional ByVal version As Integer = 8) As TestMap
+        Dim map As New TestMap(version)
         For i As Integer = 1 To first
             map.Add("scen", "scenery\rock" & i, 16)
         Next
@@ -14,6 +15,7 @@ Public Class MetaTests
         Dim rifle As TestTag = map.Add("bitm", "objects\weapons\rifle\bitmaps\rifle", 32)
         Dim bullet As TestTag = map.Add("proj", "objects\weapons\rifle\bullet", 32)
         map.Add("bitm", "objects\weapons\pistol\bitmaps\pistol", 32)
+        map.Add("proj", "objects\weapons\rocket\rocket", 32)
         bullet.PutDependency(0, rifle)
         weap.PutDependency(8, rifle)
         weap.Put(28, bullet.ID)
@@ -70,7 +72,7 @@ Public Class MetaTests
         Dim folder As String = Fresh("batch")
         MainSc.ofdFolder.SelectedPath = folder
         Assert.Equal(New String() {"Browse For Folder", "Done Writing Meta"}, Boxes(Sub() MapSc.butBatchExtract.PerformClick()).ToArray())
-        Assert.Equal(5, Directory.GetFiles(folder, "*.meta", SearchOption.AllDirectories).Length)
+        Assert.Equal(6, Directory.GetFiles(folder, "*.meta", SearchOption.AllDirectories).Length)
         Assert.Equal(map.Tags(4).Meta, File.ReadAllBytes(Path.Combine(folder, "objects/weapons/pistol/bitmaps/pistol.bitm.meta")))
         Assert.Equal(map.Tags(0).Meta, File.ReadAllBytes(Path.Combine(folder, "scenery/rock1.scen.meta")))
     End Sub

@@ -427,7 +427,7 @@ Partial Public Class frmMain
     ''' </summary>
     Public Function Unsigned(ByVal i As Integer) As Long ' Purpose: Cause vb.net displays signed ints, and that is evil.
         Dim Temp As Long
-        Temp = Val("&H" & Hex(i))
+        Temp = i
         If Temp < 0 Then
             Temp = Temp + 4294967296
         End If

@@ -147,6 +147,7 @@ Partial Public Class frmMain
         'Reads the bitm metadata from a map into memory
         'Intype: [nothing]
         'Returns: [Nothing]
+        RawDataSc.treBitmaps.Nodes.Clear()
         Dim FS As New FileStream(HaloMap.mapSelection, FileMode.Open)
         Dim BR As New BinaryReader(FS)
         BR.BaseStream.Position = HaloMap.tag(POS).MetaOffset + 68
@@ -157,7 +158,6 @@ Partial Public Class frmMain
             FS.Close()
             Throw New EndOfStreamException("The bitmap table lies outside the map file.")
         End If
-        RawDataSc.treBitmaps.Nodes.Clear()
 
         ReDim bitm.bitmInfo(bitm.imageCount)
         Dim i As Integer
@@ -347,8 +347,8 @@ Partial Public Class frmMain
             Dim h As Integer = .Height
 
             curbitm = .ReadBin(FS)
-            If bitm.bitmInfo(ii).Format = 11 Or bitm.bitmInfo(ii).Format = 10 Then curbitm = SwizzlePicture(curbitm, w, h, -1, 32, SwizzleType.Swizzle)
-            If bitm.bitmInfo(ii).Format = 8 Or bitm.bitmInfo(ii).Format = 6 Or bitm.bitmInfo(ii).Format = 9 Then curbitm = SwizzlePicture(curbitm, w, h, -1, 16, SwizzleType.Swizzle)
+            If bitm.bitmInfo(ii).Format = 11 Or bitm.bitmInfo(ii).Format = 10 Then curbitm = SwizzlePicture(curbitm, w, h, -1, 32, SwizzleType.DeSwizzle)
+            If bitm.bitmInfo(ii).Format = 8 Or bitm.bitmInfo(ii).Format = 6 Or bitm.bitmInfo(ii).Format = 9 Then curbitm = SwizzlePicture(curbitm, w, h, -1, 16, SwizzleType.DeSwizzle)
 
             HEAD.generate(bitm.bitmInfo(ii))
             HEAD.writeStruct(BW)
@@ -568,8 +568,8 @@ Partial Public Class frmMain
         'Intype: [integer]
         'Returns: [nothing]
 
-        RawDataSc.lblMODEOffset.Text = Hex(mode.modelInfo(position).rawDataOffset)
-        RawDataSc.lblModeSiz.Text = mode.modelInfo(position).rawDataSize
+        RawDataSc.lblMODEOffset.Text = Hex(Unsigned(mode.modelInfo(position).rawDataOffset))
+        RawDataSc.lblMODESize.Text = mode.modelInfo(position).rawDataSize
 
     End Function
 #End Region

@@ -511,7 +511,7 @@ Partial Public Class frmMain
         MapSc.lblIndexOffset.Text = "0x" & Hex(HaloMap.indexOffset)
         MapSc.lblNumOfTags.Text = HaloMap.tagCount
         ' Only Halo 2 maps carry a signature.
-        If HaloMap.version = 8 Then MapSc.lblSig.Text = "0x" & Hex(HaloMap.encryptionSig)
+        If HaloMap.version = 8 Then MapSc.lblSig.Text = "0x" & Hex(Unsigned(HaloMap.encryptionSig))
         t3hMagic = HaloMap.mapMagic
         MapSc.butOpen.Hide()
         MapSc.butClose.Show()

@@ -509,7 +509,7 @@ Partial Class frmRawData
         '
         Me.lblMODESize.Anchor = CType(((System.Windows.Forms.AnchorStyles.Top Or System.Windows.Forms.AnchorStyles.Left) _
                     Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
-        Me.lblMODESize.Location = New System.Drawing.Point(80, 152)
+        Me.lblMODESize.Location = New System.Drawing.Point(80, 168)
         Me.lblMODESize.Name = "lblMODESize"
         Me.lblMODESize.Size = New System.Drawing.Size(232, 16)
         Me.lblMODESize.TabIndex = 5
@@ -518,7 +518,7 @@ Partial Class frmRawData
         '
         Me.lblMODEOffset.Anchor = CType(((System.Windows.Forms.AnchorStyles.Top Or System.Windows.Forms.AnchorStyles.Left) _
                     Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
-        Me.lblMODEOffset.Location = New System.Drawing.Point(80, 168)
+        Me.lblMODEOffset.Location = New System.Drawing.Point(80, 152)
         Me.lblMODEOffset.Name = "lblMODEOffset"
         Me.lblMODEOffset.Size = New System.Drawing.Size(232, 16)
         Me.lblMODEOffset.TabIndex = 6

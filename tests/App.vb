@@ -64,9 +64,10 @@ Public Module App
     End Sub
 
     ''' <summary>
-    ''' Runs the action and answers each message box it shows; returns their texts.
+    ''' Runs the action and answers each message box it shows, and each file dialog with file;
+    ''' returns their texts.
     ''' </summary>
-    Public Function Boxes(ByVal action As Action, Optional ByVal answer As DialogResult = DialogResult.OK) As List(Of String)
+    Public Function Boxes(ByVal action As Action, Optional ByVal answer As DialogResult = DialogResult.OK, Optional ByVal file As String = Nothing) As List(Of String)
         Dim texts As New List(Of String)
         Dim timer As New Timer
         timer.Interval = 50
@@ -75,8 +76,15 @@ Public Module App
                                        If f.Modal Then
                                            Dim field As FieldInfo = f.GetType().GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance)
                                            texts.Add(If(field Is Nothing, f.Text, field.GetValue(f)))
-                                           f.DialogResult = answer
-                                           f.Close()
+                                           Dim dialog As Object = f.GetType().GetField("owner", BindingFlags.NonPublic Or BindingFlags.Instance)?.GetValue(f)
+                                           If TypeOf dialog Is FileDialog Then
+                                               ' Mono's file dialog: type the file's name and press Open or Save.
+                                               CType(GetType(FileDialog).GetField("fileNameComboBox", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(dialog), ComboBox).Text = file
+                                               CType(GetType(FileDialog).GetField("openSaveButton", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(dialog), Button).PerformClick()
+                                           Else
+                                               f.DialogResult = answer
+                                               f.Close()
+                                           End If
                                        End If
                                    Next
                                End Sub

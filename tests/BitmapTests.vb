@@ -14,22 +14,43 @@ Public Class BitmapTests
     End Function
 
     ''' <summary>
-    ''' The texel's index in an 8x8 swizzled texture: bits taken in turn from x and y.
+    ''' The texel's index in a swizzled texture of up to 16x16: bits taken in turn from x and y.
     ''' </summary>
     Private Shared Function Swizzled(ByVal x As Integer, ByVal y As Integer) As Integer
-        Return (x And 1) Or ((y And 1) << 1) Or ((x And 2) << 1) Or ((y And 2) << 2) Or ((x And 4) << 2) Or ((y And 4) << 3)
+        For b As Integer = 0 To 3
+            Swizzled = Swizzled Or (((x >> b) And 1) << (2 * b)) Or (((y >> b) And 1) << (2 * b + 1))
+        Next
     End Function
+
+    ''' <summary>
+    ''' A swizzled A8R8G8B8 image of size x size texels of the given colours.
+    ''' </summary>
+    Private Shared Function SwizzledArgb(ByVal size As Integer, ByVal colour As Func(Of Integer, Integer, Color)) As Byte()
+        Dim argb(size * size * 4 - 1) As Byte
+        For y As Integer = 0 To size - 1
+            For x As Integer = 0 To size - 1
+                BitConverter.GetBytes(colour(x, y).ToArgb()).CopyTo(argb, Swizzled(x, y) * 4)
+            Next
+        Next
+        Return argb
+    End Function
+
+    Private Shared ReadOnly Ramp As Func(Of Integer, Integer, Color) = Function(x, y) Color.FromArgb(255, &H80, y * 16, x * 16)
+    ' White, magenta, cyan and gray quadrants.
+    Private Shared ReadOnly Quadrants As Func(Of Integer, Integer, Color) = Function(x, y) {Color.White, Color.Magenta, Color.Cyan, Color.Gray}(x \ 8 + 2 * (y \ 8))
 
     Public Shared Images As New List(Of Byte())
 
     ''' <summary>
     ''' A bitm tag whose image table lists 8x8 images of DXT1, DXT3, DXT5 and swizzled A8R8G8B8
-    ''' data, all in the map.
+    ''' data, and one with a 16x16 A8R8G8B8 image, all in the map after rawBefore bytes.
     ''' </summary>
-    Public Shared Function BitmapMap() As TestMap
+    Public Shared Function BitmapMap(Optional ByVal rawBefore As Integer = 0) As TestMap
         Dim map As New TestMap(8)
+        map.AddRaw(New Byte(rawBefore - 1) {})
         map.Add("weap", "objects\weapons\rifle\rifle", 16)
         Dim bitm As TestTag = map.Add("bitm", "objects\weapons\rifle\bitmaps\rifle", 76 + 4 * 116)
+        Dim scope As TestTag = map.Add("bitm", "objects\weapons\rifle\bitmaps\scope", 76 + 116)
         Dim dxt3 As New List(Of Byte)
         For k As Integer = 0 To 7
             dxt3.Add(CByte((2 * k) Or ((2 * k + 1) << 4)))
@@ -42,34 +63,35 @@ Public Class BitmapTests
         Next
         dxt5.AddRange(BitConverter.GetBytes(bits).Take(6))
         dxt5.AddRange(Dxt1Block)
-        Dim argb(255) As Byte
-        For y As Integer = 0 To 7
-            For x As Integer = 0 To 7
-                Bytes(x * 16, y * 16, &H80, 255).CopyTo(argb, Swizzled(x, y) * 4)
-            Next
-        Next
         Images.Clear()
         Images.Add(Repeat(Dxt1Block, 3).Concat(Dxt1Transparent).ToArray())
         Images.Add(Repeat(dxt3.ToArray(), 4))
         Images.Add(Repeat(dxt5.ToArray(), 4))
-        Images.Add(argb)
-        Dim formats() As Integer = {14, 15, 16, 11}
-        bitm.Put(68, 4)
+        Images.Add(SwizzledArgb(8, Ramp))
+        PutImages(map, bitm, 8, {14, 15, 16, 11}, Images)
+        PutImages(map, scope, 16, {11}, {SwizzledArgb(16, Quadrants)})
+        Return map
+    End Function
+
+    ''' <summary>
+    ''' Writes the bitm tag's image table at 76, one entry per image, and adds the images as raw data.
+    ''' </summary>
+    Private Shared Sub PutImages(ByVal map As TestMap, ByVal bitm As TestTag, ByVal size As Short, ByVal formats() As Integer, ByVal data As IList(Of Byte()))
+        bitm.Put(68, data.Count)
         bitm.Put(72, bitm.Offset + 76 + TestMap.Magic)
-        For i As Integer = 0 To 3
+        For i As Integer = 0 To data.Count - 1
             Dim entry As Integer = 76 + 116 * i
             TestMap.ClassBytes("mtib").CopyTo(bitm.Meta, entry)
-            BitConverter.GetBytes(CShort(8)).CopyTo(bitm.Meta, entry + 4)
-            BitConverter.GetBytes(CShort(8)).CopyTo(bitm.Meta, entry + 6)
+            BitConverter.GetBytes(size).CopyTo(bitm.Meta, entry + 4)
+            BitConverter.GetBytes(size).CopyTo(bitm.Meta, entry + 6)
             BitConverter.GetBytes(CShort(formats(i))).CopyTo(bitm.Meta, entry + 12)
-            bitm.Put(entry + 28, map.AddRaw(Images(i)))
+            bitm.Put(entry + 28, map.AddRaw(data(i)))
             For v As Integer = 1 To 5
                 bitm.Put(entry + 28 + 4 * v, -1)
             Next
-            bitm.Put(entry + 52, Images(i).Length)
+            bitm.Put(entry + 52, data(i).Length)
         Next
-        Return map
-    End Function
+    End Sub
 
     Private Function Preview(ByVal image As Integer) As Bitmap
         RawDataSc.treBitmaps.SelectedNode = RawDataSc.treBitmaps.Nodes(image - 1)
@@ -118,7 +140,7 @@ Public Class BitmapTests
         b = Preview(4)
         For y As Integer = 0 To 7
             For x As Integer = 0 To 7
-                Assert.Equal(Color.FromArgb(255, &H80, y * 16, x * 16).ToArgb(), b.GetPixel(x, y).ToArgb())
+                Assert.Equal(Ramp(x, y).ToArgb(), b.GetPixel(x, y).ToArgb())
             Next
         Next
     End Sub
@@ -147,5 +169,40 @@ Public Class BitmapTests
         Next
         Assert.Equal("Bitmap being injected must be DXT1." & vbCrLf, MainSc.InjectDDS(Dds(2, 14), 2))
         Assert.Equal(before, File.ReadAllBytes(MainSc.HaloMap.mapSelection))
+    End Sub
+
+    <Fact>
+    Public Sub ImagesAt0x8000To0xFFFFAreReadFromTheMap()
+        Open(BitmapMap(&H9000))
+        MainSc.mnuWindowsRawData.PerformClick()
+        Assert.Empty(Boxes(Sub() SelectTag(2)))
+        Assert.Equal("Internal", RawDataSc.lblBitmLocation.Text)
+        Assert.Equal("0xF000", RawDataSc.lblBitmOffset.Text)
+        Assert.Equal(Colours(0).ToArgb(), Preview(1).GetPixel(0, 0).ToArgb())
+        Assert.Equal(New Long() {32768, 61440, 4294967295L, 3221225728L}, New Integer() {&H8000, &HF000, -1, &HC0000100}.Select(Function(i) MainSc.Unsigned(i)).ToArray())
+    End Sub
+
+    <Fact>
+    Public Sub ChoosingAnotherBitmapTagShowsItsImages()
+        OpenBitmap()
+        Preview(2)
+        SelectTag(3)
+        Assert.Equal(New String() {"Image1 (16x16)"}, RawDataSc.treBitmaps.Nodes.Cast(Of TreeNode).Select(Function(n) n.Text).ToArray())
+        Assert.Equal(Color.Magenta.ToArgb(), CType(RawDataSc.pbxBitmPreview.Image, Bitmap).GetPixel(12, 3).ToArgb())
+    End Sub
+
+    <Fact>
+    Public Sub AnExtractedBitmapHoldsTheRowsThePreviewShows()
+        OpenBitmap()
+        SelectTag(3)
+        Dim file As String = TempFile("scope.dds")
+        IO.File.Delete(file)
+        Assert.Equal(New String() {"Save Bitmap", "Done extracting bitmap"}, Boxes(Sub() InvokeClick(RawDataSc.butExtractBitmap), file:=file).ToArray())
+        Dim dds() As Byte = IO.File.ReadAllBytes(file)
+        For y As Integer = 0 To 15
+            For x As Integer = 0 To 15
+                Assert.Equal(Quadrants(x, y).ToArgb(), BitConverter.ToInt32(dds, 128 + (16 * y + x) * 4))
+            Next
+        Next
     End Sub
 End Class

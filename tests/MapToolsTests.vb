@@ -7,8 +7,11 @@ Public Class MapToolsTests
 
     <Fact>
     Public Sub FixingTheSignatureWritesTheXorAndShowsIt()
-        Dim map() As Byte = MapTests.Halo2().Write("")
-        Open(MapTests.Halo2())
+        Dim halo2 As TestMap = MapTests.Halo2()
+        halo2.Signature = &HDEADBEEF
+        Dim map() As Byte = halo2.Write("")
+        Open(halo2)
+        Assert.Equal("0xDEADBEEF", MapSc.lblSig.Text)
         MainSc.ClickSigFix = True
         Assert.Equal(New String() {"The signature is fixed"}, Boxes(Sub() MainSc.FixT3hStupidSig()).ToArray())
         Dim written() As Byte = File.ReadAllBytes(MainSc.HaloMap.mapSelection)

@@ -4,10 +4,12 @@ Public Class SoundTests
 
     ''' <summary>
     ''' Two sounds and the ugh! tag that finds their chunks: the first (stereo, Xbox ADPCM, pitch
-    ''' range 1) has two chunks in this map, the second (pitch range 0) one in shared.map.
+    ''' range 1) has two chunks in this map after rawBefore bytes, the second (pitch range 0)
+    ''' one in shared.map.
     ''' </summary>
-    Private Function SoundMap() As TestMap
+    Private Function SoundMap(ByVal rawBefore As Integer) As TestMap
         Dim map As New TestMap(8)
+        map.AddRaw(New Byte(rawBefore - 1) {})
         Dim sound As TestTag = map.Add("snd!", "sound\weapons\rifle\fire", 20)
         Dim reload As TestTag = map.Add("snd!", "sound\weapons\rifle\reload", 20)
         Dim gestalt As TestTag = map.Add("ugh!", "i've got a lovely bunch of coconuts", 72 + 2 * 12 + 2 * 16 + 3 * 12)
@@ -29,8 +31,8 @@ Public Class SoundTests
         Return map
     End Function
 
-    Private Sub OpenSound(ByVal tag As Integer)
-        Open(SoundMap())
+    Private Sub OpenSound(ByVal tag As Integer, Optional ByVal rawBefore As Integer = 0)
+        Open(SoundMap(rawBefore))
         MainSc.mnuWindowsRawData.PerformClick()
         SelectTag(tag)
     End Sub
@@ -79,6 +81,16 @@ Public Class SoundTests
     End Sub
 
     <Fact>
+    Public Sub AChunkAt0x8000To0xFFFFIsSavedFromTheMap()
+        OpenSound(1, &H9000)
+        Assert.Equal("Internal", RawDataSc.lblSoundMap.Text)
+        Assert.Equal("0xF000", RawDataSc.lblSoundOffset.Text)
+        Dim file As String = TempFile("chunk.wav")
+        MainSc.SaveChunk(file, 0, False)
+        Assert.Equal(ChunkA, IO.File.ReadAllBytes(file))
+    End Sub
+
+    <Fact>
     Public Sub AHalo1SoundHasNoEditor()
         Dim map As New TestMap(7)
         map.Add("snd!", "sound\rifle", 20)
@@ -98,7 +110,7 @@ Public Class SoundTests
             mode.PutReflexive(36, 2, 44)
             mode.Put(44 + 52, &H8000 + name.Length)
             mode.Put(44 + 56, &H400)
-            mode.Put(44 + 152, &H9000)
+            mode.Put(44 + 152, &H80001000)
             mode.Put(44 + 156, &H200)
         Next
         Open(map)
@@ -108,9 +120,13 @@ Public Class SoundTests
         Assert.Equal(New String() {"Model1", "Model2"}, RawDataSc.treModels.Nodes.Cast(Of TreeNode).Select(Function(n) n.Text).ToArray())
         Assert.Equal("2", RawDataSc.lblModelCount.Text)
         Assert.Equal("800E", RawDataSc.lblMODEOffset.Text)
-        Assert.Equal("1024", RawDataSc.lblModeSiz.Text)
+        Assert.Equal("1024", RawDataSc.lblMODESize.Text)
         RawDataSc.treModels.SelectedNode = RawDataSc.treModels.Nodes(1)
-        Assert.Equal("9000", RawDataSc.lblMODEOffset.Text)
-        Assert.Equal("512", RawDataSc.lblModeSiz.Text)
+        Assert.Equal("80001000", RawDataSc.lblMODEOffset.Text)
+        Assert.Equal("512", RawDataSc.lblMODESize.Text)
+        ' Each value stands beside its own caption.
+        Assert.Equal("Model Size:", RawDataSc.lblModeSiz.Text)
+        Assert.Equal(RawDataSc.lblModeOff.Top, RawDataSc.lblMODEOffset.Top)
+        Assert.Equal(RawDataSc.lblModeSiz.Top, RawDataSc.lblMODESize.Top)
     End Sub
 End Class

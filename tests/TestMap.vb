@@ -42,6 +42,7 @@ Public Class TestMap
     Public Version As Integer
     Public Name As String = "testmap"
     Public Build As String = "02.09.27.09809"
+    Public Signature As Integer
     Public Tags As New List(Of TestTag)
     Private raw As New List(Of Byte)
 
@@ -99,6 +100,8 @@ Public Class TestMap
             w.Write(Text.Encoding.ASCII.GetBytes(Name))
             w.BaseStream.Position = 708
             w.Write(pathStart)
+            w.BaseStream.Position = 720
+            w.Write(Signature)
             w.BaseStream.Position = 2048
             w.Write(&H7C012345)
             w.Write(0)

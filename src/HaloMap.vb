@@ -271,6 +271,7 @@ Public Class HaloMap
                         End If
                     Next k
                 Next j
+                tag(tagCount).metaSize = decompressSize - tag(tagCount).metaOffset
 
                 ReDim ExistingTags(0)
                 For l = 1 To tagCount
@@ -613,8 +614,8 @@ Public Class HaloMap
                 Dim normalize As Int32 = (CInt((RoundUp(mapWS.Length / 2048)) * 2048))
                 mapWS.SetLength(normalize)
 
-                mapBR.BaseStream.Position = 8
-                mapBW.Write(testOriginal)
+                mapBW.BaseStream.Position = 8
+                mapBW.Write(CInt(testOriginal))
 
                 mapFS.Close()
                 mapFS = Nothing
@@ -697,6 +698,7 @@ Public Class HaloMap
                 Err.Raise(Return_ErrorNum, "ZCompressByteArray >> ZLIB.Uncompress()", GetErrorDescription(Return_ErrorNum))
                 Exit Function
             End If
+            ReDim Preserve Return_Array(lngOriginalByteArraySize - 1)
 
             'No errors were registered so return success
             Return True

@@ -1,6 +1,6 @@
 ''' <summary>
-''' Decodes DXT1, DXT2/3 and DXT4/5 block-compressed bitmaps into 32-bit pixels in the byte order
-''' of Format32bppArgb (B, G, R, A), and writes text over a preview.
+''' Decodes DXT1, DXT2/3 and DXT4/5 block-compressed bitmaps and 16-bit ones into 32-bit pixels in
+''' the byte order of Format32bppArgb (B, G, R, A), and writes text over a preview.
 ''' </summary>
 Public Class ImageLib
 
@@ -102,6 +102,27 @@ Public Class ImageLib
         colours(index, 1) = (((c >> 5) And 63) << 2) Or (((c >> 5) And 63) >> 4)
         colours(index, 2) = (((c >> 11) And 31) << 3) Or (((c >> 11) And 31) >> 2)
     End Sub
+
+    ''' <summary>
+    ''' Spreads 16-bit R5G6B5 (format 6) or A4R4G4B4 (format 9) pixels into 32-bit ones.
+    ''' </summary>
+    Public Function Decode16(ByVal data() As Byte, ByVal format As Integer) As Byte()
+        Dim outBin(data.Length * 2 - 1) As Byte
+        Dim colours(0, 2) As Integer
+        Dim i, k, c As Integer
+        For i = 0 To data.Length \ 2 - 1
+            c = data(2 * i) Or (CInt(data(2 * i + 1)) << 8)
+            SetColour(colours, 0, c)
+            For k = 0 To 3
+                If format = 9 Then
+                    outBin(4 * i + k) = ((c >> (4 * k)) And 15) * 17
+                Else
+                    outBin(4 * i + k) = IIf(k = 3, 255, colours(0, k Mod 3))
+                End If
+            Next
+        Next
+        Return outBin
+    End Function
 
     ''' <summary>
     ''' Draws text over the bitmap, at its top left or centred, with or without a dark shadow.

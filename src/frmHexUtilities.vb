@@ -111,7 +111,7 @@ Partial Public Class frmHexUtilities
             ' pointer's byte order.
             txtHex.Text = Hex(Val("&H" & meta_offset.Text) + Val("&H" & txtHex.Text) + modMain.MainSc.t3hMagic)
             Dim elements As String = txtHex.Text
-            If Len(elements) Mod 2 <> 0 Then elements = elements & "0"
+            If Len(elements) Mod 2 <> 0 Then elements = "0" & elements
             If Len(elements) >= 2 Then
                 ind = Len(elements)
                 While ind >= 1

@@ -216,7 +216,9 @@ Partial Public Class frmMain
                     If tagIndex > 0 And Not RecursiveDuplicate(depFile & "." & depClass) Then
                         prevExtractedTag(prevExtractedTag.Length - 1) = depFile & "." & depClass
                         ReDim Preserve prevExtractedTag(prevExtractedTag.Length)
-                        tagFileName = HaloMap.tag(tagIndex).filePath.Substring(HaloMap.tag(tagIndex).filePath.LastIndexOf("\") + 1) & "." & HaloMap.tag(tagIndex).tagClass & ".meta"
+                        If depClass = "<fx>" Then depClass = "-fx-"
+                        If depClass = "sfx+" Then depClass = "sfx-"
+                        tagFileName = HaloMap.tag(tagIndex).filePath.Substring(HaloMap.tag(tagIndex).filePath.LastIndexOf("\") + 1) & "." & depClass & ".meta"
                         ' The recursive call shares the same map stream and output root, and
                         ' resets the progress bar for each tag.
                         ExtractMeta(tagIndex, savedFile, tagFileName, True, FS, False)
@@ -352,7 +354,7 @@ Partial Public Class frmMain
                     translation = CInt(HexToDec(node.ChildNodes(1).InnerText))
                     ' A reflexive is rebuilt as a map address: metaOffset + Translation +
                     ' mapMagic.
-                    pointerHex = Hex(Unsigned(CInt(HaloMap.tag(tag).metaOffset + translation + HaloMap.mapMagic)))
+                    pointerHex = Hex(Unsigned(CInt(HaloMap.tag(tag).metaOffset + translation + HaloMap.mapMagic))).PadLeft(8, "0"c)
                     ' Hex pairs are stored lowest byte first, so "1A2B3C4D" becomes 4D 3C 2B 1A.
                     metaData(location) = CByte(Val("&H" & Mid(pointerHex, 7, 2)))
                     metaData(location + 1) = CByte(Val("&H" & Mid(pointerHex, 5, 2)))
@@ -363,7 +365,7 @@ Partial Public Class frmMain
                     depClass = node.ChildNodes(1).InnerText
                     depFile = node.ChildNodes(2).InnerText
                     ' The ID is looked up again by class and path so it matches this map's index.
-                    idHex = Hex(LocateByMoreStuff(depClass, depFile))
+                    idHex = Hex(LocateByMoreStuff(depClass, depFile)).PadLeft(8, "0"c)
                     metaData(location) = CByte(Val("&H" & Mid(idHex, 7, 2)))
                     metaData(location + 1) = CByte(Val("&H" & Mid(idHex, 5, 2)))
                     metaData(location + 2) = CByte(Val("&H" & Mid(idHex, 3, 2)))

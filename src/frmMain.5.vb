@@ -120,8 +120,8 @@ Partial Public Class frmMain
         Next
 
         Dim fileSplit() As String = Split(fileName, ".")
-        Dim path As String = fileSplit(0) & "(" & fileSplit(1) & ")"
-        MkDir(path)
+        Dim path As String = fileName.Substring(0, InStrRev(fileName, ".") - 1) & "(" & fileSplit(UBound(fileSplit)) & ")"
+        If Not Directory.Exists(path) Then MkDir(path)
 
         Dim ii As Integer
         For ii = 1 To bitm.imageCount
@@ -283,11 +283,11 @@ Partial Public Class frmMain
                 decodedChunk = img.DecodeDXT23(h, w, current)
             Case 16
                 decodedChunk = img.DecodeDXT45(h, w, current)
-            Case 6, 10, 11
+            Case 10, 11
                 decodedChunk = SwizzlePicture(current, w, h, -1, 32, SwizzleType.DeSwizzle)
 
-            Case 9
-                decodedChunk = SwizzlePicture(current, w, h, -1, 16, SwizzleType.DeSwizzle)
+            Case 6, 9
+                decodedChunk = img.Decode16(SwizzlePicture(current, w, h, -1, 16, SwizzleType.DeSwizzle), bitm.bitmInfo(index).Format)
 
             Case Else
                 s = (64 * 64) * 4

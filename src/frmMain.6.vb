@@ -166,7 +166,7 @@ Partial Public Class frmMain
                 Case Is = bitmEnum.BITM_FORMAT_A8R8G8B8
                     bpp = 32
                 Case Is = bitmEnum.BITM_FORMAT_A8
-                    bpp = 32
+                    bpp = 8
             End Select
             ' Example: a 256-wide A8R8G8B8 texture gives 256 * (32 / 8) = 1024. Formats not listed
             ' above leave bpp at 0, so the value is 0.
@@ -259,7 +259,7 @@ Partial Public Class frmMain
                     fourCC = "DXT3"
                     Flags += DDSEnum.DDPF_FOURCC
                 Case Is = bitmEnum.BITM_FORMAT_DXT4AND5
-                    fourCC = "DXT4"
+                    fourCC = "DXT5"
                     Flags += DDSEnum.DDPF_FOURCC
                 Case Else
                     ' Formats without a four-character code still get four NUL characters, so
@@ -306,10 +306,10 @@ Partial Public Class frmMain
                     BBitMask = &H1F ' 31
                     RGBAlphaBitMask = &H8000 ' 32768
                 Case Is = bitmEnum.BITM_FORMAT_A4R4G4B4
-                    RBitMask = &HF000 '61440
+                    RBitMask = &HF00 ' 3840
                     GBitMask = &HF0 ' 240
                     BBitMask = &HF ' 15
-                    RGBAlphaBitMask = &HF00000 ' 15728640
+                    RGBAlphaBitMask = &HF000 ' 61440
                 Case Is = bitmEnum.BITM_FORMAT_X8R8G8B8
                     RBitMask = &HFF0000 ' 16711680
                     GBitMask = &HFF00 ' 65280

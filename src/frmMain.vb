@@ -261,7 +261,7 @@ Partial Public Class frmMain
                     Return "Actor Variant"
                 Case "antr"
                     Return "Animation Trigger"
-                Case "sky"
+                Case "sky "
                     Return "Sky"
                 Case "grhi"
                     Return "Grenade HUD Interface"

@@ -35,6 +35,19 @@ Public Class BitmapTests
         Return argb
     End Function
 
+    ''' <summary>
+    ''' A swizzled 8x8 image of 16-bit texels whose quadrants hold the four values.
+    ''' </summary>
+    Private Shared Function Swizzled16(ParamArray quadrants() As Integer) As Byte()
+        Dim texels(8 * 8 * 2 - 1) As Byte
+        For y As Integer = 0 To 7
+            For x As Integer = 0 To 7
+                BitConverter.GetBytes(CUShort(quadrants(x \ 4 + 2 * (y \ 4)))).CopyTo(texels, Swizzled(x, y) * 2)
+            Next
+        Next
+        Return texels
+    End Function
+
     Private Shared ReadOnly Ramp As Func(Of Integer, Integer, Color) = Function(x, y) Color.FromArgb(255, &H80, y * 16, x * 16)
     ' White, magenta, cyan and gray quadrants.
     Private Shared ReadOnly Quadrants As Func(Of Integer, Integer, Color) = Function(x, y) {Color.White, Color.Magenta, Color.Cyan, Color.Gray}(x \ 8 + 2 * (y \ 8))
@@ -43,7 +56,8 @@ Public Class BitmapTests
 
     ''' <summary>
     ''' A bitm tag whose image table lists 8x8 images of DXT1, DXT3, DXT5 and swizzled A8R8G8B8
-    ''' data, and one with a 16x16 A8R8G8B8 image, all in the map after rawBefore bytes.
+    ''' data, one with a 16x16 A8R8G8B8 image and one with 8x8 R5G6B5 and A4R4G4B4 images, all in
+    ''' the map after rawBefore bytes.
     ''' </summary>
     Public Shared Function BitmapMap(Optional ByVal rawBefore As Integer = 0) As TestMap
         Dim map As New TestMap(8)
@@ -51,6 +65,7 @@ Public Class BitmapTests
         map.Add("weap", "objects\weapons\rifle\rifle", 16)
         Dim bitm As TestTag = map.Add("bitm", "objects\weapons\rifle\bitmaps\rifle", 76 + 4 * 116)
         Dim scope As TestTag = map.Add("bitm", "objects\weapons\rifle\bitmaps\scope", 76 + 116)
+        Dim sixteen As TestTag = map.Add("bitm", "objects\weapons\rifle\bitmaps\sixteen", 76 + 2 * 116)
         Dim dxt3 As New List(Of Byte)
         For k As Integer = 0 To 7
             dxt3.Add(CByte((2 * k) Or ((2 * k + 1) << 4)))
@@ -70,6 +85,7 @@ Public Class BitmapTests
         Images.Add(SwizzledArgb(8, Ramp))
         PutImages(map, bitm, 8, {14, 15, 16, 11}, Images)
         PutImages(map, scope, 16, {11}, {SwizzledArgb(16, Quadrants)})
+        PutImages(map, sixteen, 8, {6, 9}, {Swizzled16(&HF800, &H7E0, &H1F, &HFFFF), Swizzled16(&HFF00, &H80F0, &HF00F, &HFFF)})
         Return map
     End Function
 
@@ -143,6 +159,15 @@ Public Class BitmapTests
                 Assert.Equal(Ramp(x, y).ToArgb(), b.GetPixel(x, y).ToArgb())
             Next
         Next
+
+        SelectTag(4)
+        Dim sixteen()() As Color = {New Color() {Color.Red, Color.Lime, Color.Blue, Color.White}, New Color() {Color.Red, Color.FromArgb(136, 0, 255, 0), Color.Blue, Color.FromArgb(0, 255, 255, 255)}}
+        For image As Integer = 1 To 2
+            b = Preview(image)
+            For q As Integer = 0 To 3
+                Assert.Equal(sixteen(image - 1)(q).ToArgb(), b.GetPixel(2 + 4 * (q Mod 2), 2 + 4 * (q \ 2)).ToArgb())
+            Next
+        Next
     End Sub
 
     Private Function Dds(ByVal image As Integer, ByVal format As Short) As BinaryReader
@@ -204,5 +229,9 @@ Public Class BitmapTests
                 Assert.Equal(Quadrants(x, y).ToArgb(), BitConverter.ToInt32(dds, 128 + (16 * y + x) * 4))
             Next
         Next
+        Dim header() As Byte = Me.Dds(1, 16).ReadBytes(128)
+        Assert.Equal("DXT5", Text.Encoding.ASCII.GetString(header, 84, 4))
+        header = Me.Dds(1, 9).ReadBytes(128)
+        Assert.Equal(New Integer() {16, &HF00, &HF0, &HF, &HF000}, New Integer() {88, 92, 96, 100, 104}.Select(Function(o) BitConverter.ToInt32(header, o)).ToArray())
     End Sub
 End Class

@@ -39,17 +39,21 @@ Public Class MapTests
         map.Add("weap", "weapons\pistol\pistol", 48)
         map.Add("proj", "weapons\pistol\bullet", 16)
         map.Add("weap", "weapons\rifle\rifle", 16)
+        map.Add("sky ", "sky\sky", 16)
+        Dim length As Integer = map.Write("").Length
         Open(map)
         Dim tree As TreeView = TagsSc.treTagInfo
         Assert.Equal("weap - Weapon", tree.Nodes(0).Text)
         Assert.Equal("weapons\rifle\rifle", tree.Nodes(0).Nodes(1).Text)
         Assert.Equal("proj - Projectile", tree.Nodes(1).Text)
+        Assert.Equal("sky  - Sky", tree.Nodes(2).Text)
         Assert.Equal("bloodgulch", MapSc.lblInternalName.Text)
         Assert.Equal("0x3F000828", MapSc.lblPrimaryMagic.Text)
         Assert.Equal("0x3F000000", MapSc.lblSecondaryMagic.Text)
         Assert.Equal("0x828", MapSc.lblIndexOffset.Text)
-        Assert.Equal("3", MapSc.lblNumOfTags.Text)
+        Assert.Equal("4", MapSc.lblNumOfTags.Text)
         Assert.Equal(48, MainSc.HaloMap.tag(1).metaSize)
+        Assert.Equal(length - map.Tags(3).Offset, MainSc.HaloMap.tag(4).metaSize)
     End Sub
 
     <Fact>

@@ -68,7 +68,7 @@ Public Class MapToolsTests
         MainSc.ClickCompress = True
         Assert.Equal(New String() {"Done decompressing map"}, Boxes(Sub() MainSc.HaloMap.DecompressMap(file)).ToArray())
         Assert.False(MainSc.ClickCompress)
-        Assert.Equal(original, IO.File.ReadAllBytes(file).Take(original.Length).ToArray())
+        Assert.Equal(original, IO.File.ReadAllBytes(file))
         Assert.Equal(New String() {"This map is allready decompressed"}, Boxes(Sub() MainSc.HaloMap.DecompressMap(file)).ToArray())
         MapTests.Halo2().Write(file)
         Assert.Equal(New String() {"This is not a Halo 1 xbox map"}, Boxes(Sub() MainSc.HaloMap.CompressMap(file)).ToArray())
@@ -88,6 +88,6 @@ Public Class MapToolsTests
         Assert.True(MainSc.HaloMap.mapLoaded)
         Assert.Equal("beavercreek", MapSc.lblInternalName.Text)
         Assert.Equal("weap - Weapon", TagsSc.treTagInfo.Nodes(0).Text)
-        Assert.Equal(original, IO.File.ReadAllBytes(file).Take(original.Length).ToArray())
+        Assert.Equal(original, IO.File.ReadAllBytes(file))
     End Sub
 End Class

@@ -58,11 +58,13 @@ Public Class MetaTests
 
     <Fact>
     Public Sub ARecursiveExtractWritesEachReferencedTagOnceInFoldersOfItsPath()
-        Open(Weapon(0))
+        Dim map As TestMap = Weapon(0)
+        map.Tags(2).PutDependency(16, map.Add("<fx>", "sound\effects\rifle", 16))
+        Open(map)
         Dim folder As String = Extract(1, Fresh("recursive"), True)
         Dim files() As String = Directory.GetFiles(folder, "*.meta", SearchOption.AllDirectories).Select(Function(f) f.Substring(folder.Length + 1).Replace("\", "/")).OrderBy(Function(f) f).ToArray()
-        Assert.Equal(New String() {"objects/weapons/rifle/bitmaps/rifle.bitm.meta", "objects/weapons/rifle/bullet.proj.meta", "objects/weapons/rifle/rifle.weap.meta"}, files)
-        Assert.Equal(New String() {"objects\weapons\rifle\bitmaps\rifle.bitm", "objects\weapons\rifle\bullet.proj", Nothing}, MainSc.prevExtractedTag)
+        Assert.Equal(New String() {"objects/weapons/rifle/bitmaps/rifle.bitm.meta", "objects/weapons/rifle/bullet.proj.meta", "objects/weapons/rifle/rifle.weap.meta", "sound/effects/rifle.-fx-.meta"}, files)
+        Assert.Equal(New String() {"objects\weapons\rifle\bitmaps\rifle.bitm", "objects\weapons\rifle\bullet.proj", "sound\effects\rifle.<fx>", Nothing}, MainSc.prevExtractedTag)
     End Sub
 
     <Fact>

@@ -112,14 +112,17 @@ Public Class ImageLib
         Dim i, k, c As Integer
         For i = 0 To data.Length \ 2 - 1
             c = data(2 * i) Or (CInt(data(2 * i + 1)) << 8)
-            SetColour(colours, 0, c)
-            For k = 0 To 3
-                If format = 9 Then
+            If format = 9 Then
+                For k = 0 To 3
                     outBin(4 * i + k) = ((c >> (4 * k)) And 15) * 17
-                Else
-                    outBin(4 * i + k) = IIf(k = 3, 255, colours(0, k Mod 3))
-                End If
-            Next
+                Next
+            Else
+                SetColour(colours, 0, c)
+                For k = 0 To 2
+                    outBin(4 * i + k) = colours(0, k)
+                Next
+                outBin(4 * i + 3) = 255
+            End If
         Next
         Return outBin
     End Function

@@ -23,29 +23,30 @@ Public Class BitmapTests
     End Function
 
     ''' <summary>
+    ''' A swizzled image of size x size texels of bytes each, texel (x, y) holding the given bytes.
+    ''' </summary>
+    Private Shared Function SwizzledTexels(ByVal size As Integer, ByVal bytes As Integer, ByVal texel As Func(Of Integer, Integer, Byte())) As Byte()
+        Dim data(size * size * bytes - 1) As Byte
+        For y As Integer = 0 To size - 1
+            For x As Integer = 0 To size - 1
+                texel(x, y).CopyTo(data, Swizzled(x, y) * bytes)
+            Next
+        Next
+        Return data
+    End Function
+
+    ''' <summary>
     ''' A swizzled A8R8G8B8 image of size x size texels of the given colours.
     ''' </summary>
     Private Shared Function SwizzledArgb(ByVal size As Integer, ByVal colour As Func(Of Integer, Integer, Color)) As Byte()
-        Dim argb(size * size * 4 - 1) As Byte
-        For y As Integer = 0 To size - 1
-            For x As Integer = 0 To size - 1
-                BitConverter.GetBytes(colour(x, y).ToArgb()).CopyTo(argb, Swizzled(x, y) * 4)
-            Next
-        Next
-        Return argb
+        Return SwizzledTexels(size, 4, Function(x, y) BitConverter.GetBytes(colour(x, y).ToArgb()))
     End Function
 
     ''' <summary>
     ''' A swizzled 8x8 image of 16-bit texels whose quadrants hold the four values.
     ''' </summary>
     Private Shared Function Swizzled16(ParamArray quadrants() As Integer) As Byte()
-        Dim texels(8 * 8 * 2 - 1) As Byte
-        For y As Integer = 0 To 7
-            For x As Integer = 0 To 7
-                BitConverter.GetBytes(CUShort(quadrants(x \ 4 + 2 * (y \ 4)))).CopyTo(texels, Swizzled(x, y) * 2)
-            Next
-        Next
-        Return texels
+        Return SwizzledTexels(8, 2, Function(x, y) BitConverter.GetBytes(CUShort(quadrants(x \ 4 + 2 * (y \ 4)))))
     End Function
 
     Private Shared ReadOnly Ramp As Func(Of Integer, Integer, Color) = Function(x, y) Color.FromArgb(255, &H80, y * 16, x * 16)

@@ -119,8 +119,8 @@ Partial Public Class frmMain
             Next
         Next
 
-        Dim fileSplit() As String = Split(fileName, ".")
-        Dim path As String = fileName.Substring(0, InStrRev(fileName, ".") - 1) & "(" & fileSplit(UBound(fileSplit)) & ")"
+        Dim lastDot As Integer = InStrRev(fileName, ".")
+        Dim path As String = fileName.Substring(0, lastDot - 1) & "(" & fileName.Substring(lastDot) & ")"
         If Not Directory.Exists(path) Then MkDir(path)
 
         Dim ii As Integer

@@ -14,7 +14,7 @@ Public Class Swizzle
     ''' <summary>
     ''' The swizzled index of texel (x, y, z); a depth of -1 is a flat texture, with z unused.
     ''' </summary>
-    Public Function d(ByVal x As Integer, ByVal y As Integer, ByVal z As Integer) As Integer
+    Public Function Index(ByVal x As Integer, ByVal y As Integer, ByVal z As Integer) As Integer
         Dim result, bit, xb, yb, zb As Integer
         Do While (1 << xb) < width Or (1 << yb) < height Or (1 << zb) < depth
             If (1 << xb) < width Then

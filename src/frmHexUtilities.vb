@@ -35,11 +35,11 @@ Partial Public Class frmHexUtilities
 
 
     Private Sub butHexDec_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles butHexDec.Click
-        Dim MagicInHex As Boolean = False
+        Dim readAsHex As Boolean = False
         ' The direction depends only on trimmed length: under 9 characters is read as hex and
         ' shown as decimal, otherwise as decimal and shown as hex.
-        If Len(txtHex.Text.Trim(" "c)) < 9 Then MagicInHex = True
-        If MagicInHex = True Then
+        If Len(txtHex.Text.Trim(" "c)) < 9 Then readAsHex = True
+        If readAsHex = True Then
             txtHex.Text = Val("&H" & txtHex.Text)
             butHexDec.Text = "Hex"
         Else

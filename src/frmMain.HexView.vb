@@ -22,26 +22,26 @@ Partial Public Class frmMain
         pbrStatus.Maximum = curBytes.Length - 1
         pbrStatus.Value = 0
         Dim count As Integer = 1
-        Dim count2 As Integer = 1
-        Dim hexcount As New Text.StringBuilder
-        Dim uniccount As New Text.StringBuilder
+        Dim lineCount As Integer = 1
+        Dim hexText As New Text.StringBuilder
+        Dim unicodeText As New Text.StringBuilder
         Dim x As Integer
         For x = 0 To curBytes.Length - 1
             ' Keeps the form repainting while large tags are formatted.
             Application.DoEvents()
             ' A line feed goes after every 16th byte, so each line holds 16 bytes.
             If count = 16 Then 'display
-                count2 += 1
+                lineCount += 1
                 count = 0
-                hexcount.Append(DisplayByte(curBytes(x)) & vbLf)
-                uniccount.Append(DisplayUnicode(curBytes(x)) & vbLf)
+                hexText.Append(DisplayByte(curBytes(x)) & vbLf)
+                unicodeText.Append(DisplayUnicode(curBytes(x)) & vbLf)
             Else
                 If x <> curBytes.Length - 1 Then
-                    hexcount.Append(DisplayByte(curBytes(x)) & " ")
-                    uniccount.Append(DisplayUnicode(curBytes(x)) & " ")
+                    hexText.Append(DisplayByte(curBytes(x)) & " ")
+                    unicodeText.Append(DisplayUnicode(curBytes(x)) & " ")
                 Else
-                    hexcount.Append(DisplayByte(curBytes(x)))
-                    uniccount.Append(DisplayUnicode(curBytes(x)))
+                    hexText.Append(DisplayByte(curBytes(x)))
+                    unicodeText.Append(DisplayUnicode(curBytes(x)))
                 End If
             End If
             count += 1
@@ -52,11 +52,11 @@ Partial Public Class frmMain
         HexEditSc.rtbUnicode.MaxLength = (curBytes.Length - 1) * 2
 
         ' Each line is given 15 pixels of height.
-        HexEditSc.rtbHex.Height = count2 * 15
-        HexEditSc.rtbUnicode.Height = count2 * 15
+        HexEditSc.rtbHex.Height = lineCount * 15
+        HexEditSc.rtbUnicode.Height = lineCount * 15
 
-        HexEditSc.rtbHex.Text = hexcount.ToString
-        HexEditSc.rtbUnicode.Text = uniccount.ToString
+        HexEditSc.rtbHex.Text = hexText.ToString
+        HexEditSc.rtbUnicode.Text = unicodeText.ToString
 
         HexEditSc.HexScrollBar.Maximum = HexEditSc.rtbHex.Height
         ' Puts the progress bar back to a 0 to 100 range once the bytes are shown.
@@ -325,9 +325,9 @@ Partial Public Class frmMain
             Dim inFile As New FileStream(HaloMap.mapSelection, FileMode.Open)
             Dim brIn As New BinaryReader(inFile)
             ' Buttons are disabled because DoEvents lets the form take input while extracting.
-            DisableButtons() : tmpDisableButtons() : stbStatus.Text = "Status: Extracting Meta" : SpinnerOn() : Application.DoEvents()
+            DisableButtons() : DisableMapTools() : stbStatus.Text = "Status: Extracting Meta" : SpinnerOn() : Application.DoEvents()
             ExtractMeta(curPosition, SaveFolder, tempTagName, False, inFile, False)
-            EnableButtons() : tmpEnableButtons() : stbStatus.Text = "Status:" : SpinnerOff()
+            EnableButtons() : EnableMapTools() : stbStatus.Text = "Status:" : SpinnerOff()
             inFile.Close()
             inFile = Nothing
             brIn.Close()
@@ -349,10 +349,10 @@ Partial Public Class frmMain
             'open filestream
             Dim inFile As New FileStream(HaloMap.mapSelection, FileMode.Open)
             Dim brIn As New BinaryReader(inFile)
-            DisableButtons() : tmpDisableButtons() : stbStatus.Text = "Status: Extracting Meta" : SpinnerOn() : Application.DoEvents()
+            DisableButtons() : DisableMapTools() : stbStatus.Text = "Status: Extracting Meta" : SpinnerOn() : Application.DoEvents()
             ' ReDim without Preserve empties prevExtractedTag before each recursive run.
             ReDim prevExtractedTag(0) : ExtractMeta(curPosition, SaveFolder, tempTagName, True, inFile, False)
-            EnableButtons() : tmpEnableButtons() : stbStatus.Text = "Status:" : SpinnerOff()
+            EnableButtons() : EnableMapTools() : stbStatus.Text = "Status:" : SpinnerOff()
             inFile.Close()
             inFile = Nothing
             brIn.Close()

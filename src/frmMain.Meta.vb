@@ -265,7 +265,7 @@ Partial Public Class frmMain
         fs = New FileStream(HaloMap.mapSelection, FileMode.Open)
         br = New BinaryReader(fs)
         DisableButtons()
-        tmpDisableButtons()
+        DisableMapTools()
         stbStatus.Text = "Status: Extracting Meta"
         SpinnerOn()
         Application.DoEvents()
@@ -295,7 +295,7 @@ Partial Public Class frmMain
         br.Close()
         br = Nothing
         EnableButtons()
-        tmpEnableButtons()
+        EnableMapTools()
     End Function
 
     Public Function StartInjectMeta() As Object
@@ -308,7 +308,7 @@ Partial Public Class frmMain
             ofdOpen.FileName = "*.meta"
             If ofdOpen.ShowDialog() = DialogResult.Cancel Then Exit Function
             DisableButtons()
-            tmpDisableButtons()
+            DisableMapTools()
             stbStatus.Text = "Status: Injecting Meta"
             SpinnerOn()
             Application.DoEvents()
@@ -317,7 +317,7 @@ Partial Public Class frmMain
                 changesMade = True
             End If
             EnableButtons()
-            tmpEnableButtons()
+            EnableMapTools()
             stbStatus.Text = "Status:"
             SpinnerOff()
         End If
@@ -365,7 +365,7 @@ Partial Public Class frmMain
                     depClass = node.ChildNodes(1).InnerText
                     depFile = node.ChildNodes(2).InnerText
                     ' The ID is looked up again by class and path so it matches this map's index.
-                    idHex = Hex(LocateByMoreStuff(depClass, depFile)).PadLeft(8, "0"c)
+                    idHex = Hex(LocateIdentifier(depClass, depFile)).PadLeft(8, "0"c)
                     metaData(location) = CByte(Val("&H" & Mid(idHex, 7, 2)))
                     metaData(location + 1) = CByte(Val("&H" & Mid(idHex, 5, 2)))
                     metaData(location + 2) = CByte(Val("&H" & Mid(idHex, 3, 2)))

@@ -57,7 +57,7 @@ Partial Public Class frmMain
                     H.WriteHeader(BW)
                 End If
                 Dim i As Short
-                For i = 0 To Sound.Coconuts.SixthChunks - 1
+                For i = 0 To Sound.Gestalt.SixthChunks - 1
                     BRTAG.BaseStream.Seek(Sound.Information.Offset(i), 0)
                     BW.Write(BRTAG.ReadBytes(Sound.Information.Size(i)))
                 Next i
@@ -225,34 +225,34 @@ Partial Public Class frmMain
         'Returns: [string]
         Dim fileSplit() As String = Split(HaloMap.mapSelection, "\")
         Dim current As String
-        Dim flename As String
+        Dim fileName As String
         Dim n As Integer
         For n = 0 To UBound(fileSplit) - 1
             current += fileSplit(n) & "\"
         Next
 
         If bitm.bitmInfo(1).NeedsSpShared Then
-            flename = current & "single_player_shared.map"
+            fileName = current & "single_player_shared.map"
         ElseIf bitm.bitmInfo(1).NeedsShared Then
-            flename = current & "shared.map"
+            fileName = current & "shared.map"
         ElseIf bitm.bitmInfo(1).NeedsMainmenu Then
-            flename = current & "mainmenu.map"
+            fileName = current & "mainmenu.map"
         Else
-            flename = HaloMap.mapSelection
+            fileName = HaloMap.mapSelection
         End If
 
-        If File.Exists(flename) = False Then
+        If File.Exists(fileName) = False Then
             RawDataSc.treBitmaps.Nodes.Clear()
             RawDataSc.lblImageCount.Text = ""
             RawDataSc.lblBitmFormat.Text = ""
             RawDataSc.lblbitmSize.Text = ""
             RawDataSc.lblBitmOffset.Text = ""
             RawDataSc.pbxBitmPreview.Image = Nothing
-            MsgBox("The file '" & flename & "' Cannot be found, check to make sure it is in the same dirrectory as the map")
-            flename = "Error"
+            MsgBox("The file '" & fileName & "' Cannot be found, check to make sure it is in the same dirrectory as the map")
+            fileName = "Error"
         End If
 
-        Return flename
+        Return fileName
     End Function
     Public Function DisplayBitm(ByVal index As Integer)
         'Displays bitmap in preview
@@ -273,7 +273,7 @@ Partial Public Class frmMain
         h = bitm.bitmInfo(index).Height
         s = (w * h) * 4
         ReDim decodedChunk(s)
-        Dim test As Boolean = True
+        Dim hasPreview As Boolean = True
         Dim current() As Byte = bitm.bitmInfo(index).ReadBin(FS) 'Read in compressed bitmap
         Select Case bitm.bitmInfo(index).Format
 
@@ -294,14 +294,14 @@ Partial Public Class frmMain
                 ReDim decodedChunk(s)
                 h = 64
                 w = 64
-                test = False
+                hasPreview = False
         End Select
         Marshal.FreeHGlobal(ptr)
         ptr = Marshal.AllocHGlobal(s)
         Dim copy As New WINAPI
         Call copy.CopyMemory(ptr, decodedChunk, s)
         b = New Bitmap(w, h, 4 * w, Imaging.PixelFormat.Format32bppArgb, ptr)
-        If test = False Then b = img.Overlay(w, h, b, "No Preview Available", New Font("Verdana", 6), Color.White, False, False)
+        If hasPreview = False Then b = img.Overlay(w, h, b, "No Preview Available", New Font("Verdana", 6), Color.White, False, False)
         RawDataSc.pbxBitmPreview.Image = b
         RawDataSc.lblbitmSize.Text = bitm.bitmInfo(index).rawDataTotalSize
         If bitm.bitmInfo(index).rawDataOffset(0) < 0 Then
@@ -472,11 +472,11 @@ Partial Public Class frmMain
                 Select Case Action
                     Case SwizzleType.DeSwizzle
                         s = ((i * width) + j) * (BitCount / 8)
-                        d = sw.d(j, i, -1) * (BitCount / 8)
+                        d = sw.Index(j, i, -1) * (BitCount / 8)
 
                     Case SwizzleType.Swizzle
                         d = ((i * width) + j) * (BitCount / 8)
-                        s = sw.d(j, i, -1) * (BitCount / 8)
+                        s = sw.Index(j, i, -1) * (BitCount / 8)
 
                 End Select
 

@@ -603,7 +603,7 @@ Partial Public Class frmMain
         End Sub
     End Structure
 
-    Public Structure SoundCoconuts
+    Public Structure SoundGestalt
         Dim FifthIndex As Short
         Dim FifthChunks As Short
         Dim SixthIndex As Short
@@ -631,7 +631,7 @@ Partial Public Class frmMain
         Dim Unknown3 As Integer
         Dim Unknown4 As Integer
         Dim Information As SoundInfo
-        Dim Coconuts As SoundCoconuts
+        Dim Gestalt As SoundGestalt
     End Structure
 
 #End Region

@@ -173,7 +173,7 @@ Partial Public Class frmMain
         DependencySc.cmbSwapTagClass.Text = ""
         DependencySc.cmbSwapDependency.Text = ""
         DisableButtons()
-        tmpDisableButtons()
+        DisableMapTools()
         ' Adding 2^32 makes a negative identifier display as its unsigned 8-digit hex. For
         ' example, -1 becomes FFFFFFFF.
         If HaloMap.tag(curPosition).identifier < 0 Then
@@ -292,7 +292,7 @@ Partial Public Class frmMain
         End If
         SpinnerOff()
         EnableButtons()
-        tmpEnableButtons()
+        EnableMapTools()
         stbStatus.Text = "Status:"
         TagsSc.treTagInfo.Focus()
     End Function
@@ -314,21 +314,21 @@ Partial Public Class frmMain
                 RawDataSc.Size = New Size(328, 368)
                 RawDataSc.lblNoRawDataEditor.Hide()
                 RawDataSc.grpSoundEdit.Show()
-                RawDataSc.lblTheTagThing.Text = strRawDataFilename
+                RawDataSc.lblRawTagName.Text = strRawDataFilename
                 LoadSound(POS)
             ElseIf HaloMap.tag(POS).tagClass = "bitm" Then
                 RawDataSc.BringToFront()
                 RawDataSc.Size = New Size(328, 648)
                 RawDataSc.lblNoRawDataEditor.Hide()
                 RawDataSc.gbxBitm.Show()
-                RawDataSc.lblTheTagThing.Text = strRawDataFilename
+                RawDataSc.lblRawTagName.Text = strRawDataFilename
                 ReadBITMMeta()
             ElseIf HaloMap.tag(POS).tagClass = "mode" Then
                 RawDataSc.BringToFront()
                 RawDataSc.Size = New Size(328, 368)
                 RawDataSc.lblNoRawDataEditor.Hide()
                 RawDataSc.gbxModelEditor.Show()
-                RawDataSc.lblTheTagThing.Text = strRawDataFilename
+                RawDataSc.lblRawTagName.Text = strRawDataFilename
                 ReadMODEMeta()
             Else
                 RawDataSc.lblNoRawDataEditor.Show()
@@ -502,7 +502,7 @@ Partial Public Class frmMain
         If tmpInt > HaloMap.mapMagic And tmpInt <= HaloMap.mapMagic + HaloMap.mapLength Then Return True
         Return False
     End Function
-    Public Function LocateByStuff(ByVal strDependencyTagClass As String, ByVal strDependencyFilename As String) As Integer
+    Public Function LocateTagIndex(ByVal strDependencyTagClass As String, ByVal strDependencyFilename As String) As Integer
         Dim tempInt As Integer
         For tempInt = 1 To HaloMap.tagCount
             If HaloMap.tag(tempInt).tagClass = strDependencyTagClass And HaloMap.tag(tempInt).filePath = strDependencyFilename Then
@@ -511,7 +511,7 @@ Partial Public Class frmMain
         Next tempInt
         Return -1
     End Function
-    Public Function LocateByMoreStuff(ByVal strDependencyTagClass As String, ByVal strDependencyFilename As String) As Integer
+    Public Function LocateIdentifier(ByVal strDependencyTagClass As String, ByVal strDependencyFilename As String) As Integer
         Dim tempInt As Integer
         For tempInt = 1 To HaloMap.tagCount
             If HaloMap.tag(tempInt).tagClass = strDependencyTagClass And HaloMap.tag(tempInt).filePath = strDependencyFilename Then

@@ -453,12 +453,12 @@ Partial Public Class frmMain
         TagsSc.treTagInfo.Enabled = True
     End Function
 
-    Public Function tmpDisableButtons()
+    Public Function DisableMapTools()
         MapSc.gbxMapTools.Enabled = False
         MapSc.gbxTagSearch.Enabled = False
     End Function
 
-    Public Function tmpEnableButtons()
+    Public Function EnableMapTools()
         MapSc.gbxMapTools.Enabled = True
         MapSc.gbxTagSearch.Enabled = True
     End Function
@@ -616,7 +616,7 @@ Partial Public Class frmMain
         Dim fs As New IO.FileStream(HaloMap.mapSelection, IO.FileMode.Open)
         Dim bw As New IO.BinaryWriter(fs)
         Dim identifier As Integer = -1
-        If DependencySc.cmbSwapDependency.Text <> "Null" Then identifier = LocateByMoreStuff(DependencySc.cmbSwapTagClass.Text, DependencySc.cmbSwapDependency.Text)
+        If DependencySc.cmbSwapDependency.Text <> "Null" Then identifier = LocateIdentifier(DependencySc.cmbSwapTagClass.Text, DependencySc.cmbSwapDependency.Text)
         Select Case DependType
             Case 1
                 bw.BaseStream.Position = IIf(HaloMap.version = 8, location, location - 8)
@@ -669,27 +669,27 @@ Partial Public Class frmMain
         Next
         ' The 5th reflexive holds the pitch ranges, the 6th the permutations, the 9th the chunks.
         br.BaseStream.Position = ReflexiveBlock(br, gestalt, &H20, 12, Sound.Index) + 8
-        Sound.Coconuts.FifthIndex = br.ReadInt16
-        Sound.Coconuts.FifthChunks = br.ReadInt16
-        br.BaseStream.Position = ReflexiveBlock(br, gestalt, &H28, 16, Sound.Coconuts.FifthIndex) + 12
-        Sound.Coconuts.SixthIndex = br.ReadInt16
-        Sound.Coconuts.SixthChunks = br.ReadInt16
+        Sound.Gestalt.FifthIndex = br.ReadInt16
+        Sound.Gestalt.FifthChunks = br.ReadInt16
+        br.BaseStream.Position = ReflexiveBlock(br, gestalt, &H28, 16, Sound.Gestalt.FifthIndex) + 12
+        Sound.Gestalt.SixthIndex = br.ReadInt16
+        Sound.Gestalt.SixthChunks = br.ReadInt16
 
         With Sound.Information
             .Channels = Sound.Channels + 1
             .Format = Choose(Sound.Format1 + 1, "PCM (big-endian)", "Xbox ADPCM", "IMA ADPCM", "PCM (little-endian)", "WMA")
-            ReDim .Offset(Sound.Coconuts.SixthChunks - 1)
-            ReDim .Size(Sound.Coconuts.SixthChunks - 1)
+            ReDim .Offset(Sound.Gestalt.SixthChunks - 1)
+            ReDim .Size(Sound.Gestalt.SixthChunks - 1)
             .CombinedSize = 0
-            For i = 0 To Sound.Coconuts.SixthChunks - 1
-                br.BaseStream.Position = ReflexiveBlock(br, gestalt, &H40, 12, Sound.Coconuts.SixthIndex + i)
+            For i = 0 To Sound.Gestalt.SixthChunks - 1
+                br.BaseStream.Position = ReflexiveBlock(br, gestalt, &H40, 12, Sound.Gestalt.SixthIndex + i)
                 .Offset(i) = br.ReadInt32
                 .Size(i) = br.ReadInt32 And &HFFFFFF
                 .CombinedSize += .Size(i)
             Next
             ' The top two bits of an offset name the map that holds the chunk.
             .Map = Choose((Unsigned(.Offset(0)) >> 30) + 1, "Internal", "mainmenu.map", "shared.map", "single_player_shared.map")
-            For i = 0 To Sound.Coconuts.SixthChunks - 1
+            For i = 0 To Sound.Gestalt.SixthChunks - 1
                 .Offset(i) = .Offset(i) And &H3FFFFFFF
             Next
         End With
@@ -713,7 +713,7 @@ Partial Public Class frmMain
     Public Function UpdateSoundGUI(ByVal all As Boolean)
         If all Then
             RawDataSc.treSoundChunks.Nodes.Clear()
-            For i As Integer = 0 To Sound.Coconuts.SixthChunks - 1
+            For i As Integer = 0 To Sound.Gestalt.SixthChunks - 1
                 Dim chunkNode As New TreeNode("Chunk" & i + 1)
                 chunkNode.Tag = i
                 RawDataSc.treSoundChunks.Nodes.Add(chunkNode)

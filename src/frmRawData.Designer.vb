@@ -51,7 +51,7 @@ Partial Class frmRawData
     Friend WithEvents lblBitmOffset As System.Windows.Forms.Label
     Friend WithEvents butBitmInject As System.Windows.Forms.Button
     Friend WithEvents Label3 As System.Windows.Forms.Label
-    Friend WithEvents lblTheTagThing As System.Windows.Forms.Label
+    Friend WithEvents lblRawTagName As System.Windows.Forms.Label
     Friend WithEvents gbxModelEditor As System.Windows.Forms.GroupBox
     Friend WithEvents treModels As System.Windows.Forms.TreeView
     Friend WithEvents lblModeOff As System.Windows.Forms.Label
@@ -100,7 +100,7 @@ Partial Class frmRawData
         Me.Label3 = New System.Windows.Forms.Label
         Me.treModels = New System.Windows.Forms.TreeView
         Me.lblCurrentRawTag = New System.Windows.Forms.Label
-        Me.lblTheTagThing = New System.Windows.Forms.Label
+        Me.lblRawTagName = New System.Windows.Forms.Label
         Me.lblModeOff = New System.Windows.Forms.Label
         Me.lblModeSiz = New System.Windows.Forms.Label
         Me.lblMODESize = New System.Windows.Forms.Label
@@ -481,13 +481,13 @@ Partial Class frmRawData
         Me.lblCurrentRawTag.TabIndex = 19
         Me.lblCurrentRawTag.Text = "Tag:"
         '
-        'lblTheTagThing
+        'lblRawTagName
         '
-        Me.lblTheTagThing.Anchor = CType((System.Windows.Forms.AnchorStyles.Top Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
-        Me.lblTheTagThing.Location = New System.Drawing.Point(38, 16)
-        Me.lblTheTagThing.Name = "lblTheTagThing"
-        Me.lblTheTagThing.Size = New System.Drawing.Size(280, 16)
-        Me.lblTheTagThing.TabIndex = 20
+        Me.lblRawTagName.Anchor = CType((System.Windows.Forms.AnchorStyles.Top Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
+        Me.lblRawTagName.Location = New System.Drawing.Point(38, 16)
+        Me.lblRawTagName.Name = "lblRawTagName"
+        Me.lblRawTagName.Size = New System.Drawing.Size(280, 16)
+        Me.lblRawTagName.TabIndex = 20
         '
         'lblModeOff
         '
@@ -527,7 +527,7 @@ Partial Class frmRawData
         '
         Me.AutoScaleBaseSize = New System.Drawing.Size(5, 13)
         Me.ClientSize = New System.Drawing.Size(320, 621)
-        Me.Controls.Add(Me.lblTheTagThing)
+        Me.Controls.Add(Me.lblRawTagName)
         Me.Controls.Add(Me.lblCurrentRawTag)
         Me.Controls.Add(Me.lblNoRawDataEditor)
         Me.Controls.Add(Me.gbxModelEditor)

@@ -694,7 +694,7 @@ Public Class HaloMap
 
             'Decompress the byte array
             Return_ErrorNum = Uncompress(Return_Array(0), lngOriginalByteArraySize, ArrayToDecompress(0), lngByteArraySize)
-            If (Return_ErrorNum <> 0) Then
+            If (Return_ErrorNum <> Z_OK) Then
                 Err.Raise(Return_ErrorNum, "ZCompressByteArray >> ZLIB.Uncompress()", GetErrorDescription(Return_ErrorNum))
                 Exit Function
             End If
@@ -750,7 +750,7 @@ ErrorHandler:
 
             'Compress the byte array
             Return_ErrorNum = Compress(Return_Array(0), lngCompressedByteArraySize, ArrayToCompress(0), lngOriginalByteArraySize, CompressionLevel)
-            If (Return_ErrorNum <> 0) Then
+            If (Return_ErrorNum <> Z_OK) Then
                 Err.Raise(Return_ErrorNum, "ZCompressByteArray >> ZLIB.Compress()", GetErrorDescription(Return_ErrorNum))
                 Exit Function
             End If

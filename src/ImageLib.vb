@@ -112,7 +112,7 @@ Public Class ImageLib
         Dim i, k, c As Integer
         For i = 0 To data.Length \ 2 - 1
             c = data(2 * i) Or (CInt(data(2 * i + 1)) << 8)
-            If format = 9 Then
+            If format = frmMain.bitmEnum.BITM_FORMAT_A4R4G4B4 Then
                 For k = 0 To 3
                     outBin(4 * i + k) = ((c >> (4 * k)) And 15) * 17
                 Next

@@ -51,7 +51,7 @@ Partial Public Class frmHexUtilities
     Private Sub butAddMagic_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles butAddMagic.Click
         ' An unset magic is taken to mean no map is loaded.
         If modMain.MainSc.t3hMagic = Nothing Then
-            MsgBox("No map loaded", 64, "Hex Utilities")
+            MsgBox("No map loaded", MsgBoxStyle.Information, "Hex Utilities")
         Else
             txtHex.Text = Hex(Val("&H" & txtHex.Text) + modMain.MainSc.t3hMagic)
         End If
@@ -59,7 +59,7 @@ Partial Public Class frmHexUtilities
 
     Private Sub butSubtractMagic_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles butSubtractMagic.Click
         If modMain.MainSc.t3hMagic = Nothing Then
-            MsgBox("No map loaded", 64, "Hex Utilities")
+            MsgBox("No map loaded", MsgBoxStyle.Information, "Hex Utilities")
         Else
             txtHex.Text = Hex(Val("&H" & txtHex.Text) - modMain.MainSc.t3hMagic)
         End If
@@ -93,7 +93,7 @@ Partial Public Class frmHexUtilities
         txtHex.Text = swapendian_temp
 
         If modMain.MainSc.t3hMagic = Nothing Then
-            MsgBox("No map loaded", 64, "Hex Utilities")
+            MsgBox("No map loaded", MsgBoxStyle.Information, "Hex Utilities")
         Else
             ' For example, a swapped pointer of 1300 with magic 1000 and meta offset 200 gives
             ' 100.
@@ -105,7 +105,7 @@ Partial Public Class frmHexUtilities
         Dim swapcode, ind As Integer
         Dim swapendian_temp As String
         If modMain.MainSc.t3hMagic = Nothing Then
-            MsgBox("No map loaded", 64, "Hex Utilities")
+            MsgBox("No map loaded", MsgBoxStyle.Information, "Hex Utilities")
         Else
             ' This is the reverse of Follow Reflexive: add first, then swap the sum into the
             ' pointer's byte order.

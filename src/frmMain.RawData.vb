@@ -21,7 +21,7 @@ Partial Public Class frmMain
             Case Is = "Internal"
                 Dim FSTAG As New FileStream(HaloMap.mapSelection, FileMode.Open)
                 Dim BRTAG As New BinaryReader(FSTAG)
-                BRTAG.BaseStream.Seek(Sound.Information.Offset(Chunk), 0)
+                BRTAG.BaseStream.Seek(Sound.Information.Offset(Chunk), SeekOrigin.Begin)
                 If AddHeader = True Then
                     Dim H As New AdpcmHeader
                     H.GenerateHeader(Sound.Information.Size(Chunk), Sound.Information.Channels)
@@ -58,7 +58,7 @@ Partial Public Class frmMain
                 End If
                 Dim i As Short
                 For i = 0 To Sound.Gestalt.SixthChunks - 1
-                    BRTAG.BaseStream.Seek(Sound.Information.Offset(i), 0)
+                    BRTAG.BaseStream.Seek(Sound.Information.Offset(i), SeekOrigin.Begin)
                     BW.Write(BRTAG.ReadBytes(Sound.Information.Size(i)))
                 Next i
                 BRTAG.Close()
@@ -262,7 +262,7 @@ Partial Public Class frmMain
 
         Dim swiz As Boolean
         Dim FS As New FileStream(BitmLocal(), FileMode.Open)
-        If bitm.bitmInfo(index).Format = 14 Or bitm.bitmInfo(index).Format = 15 Or bitm.bitmInfo(index).Format = 16 Or bitm.bitmInfo(index).Format = 8 Or bitm.bitmInfo(index).Format = 9 Or bitm.bitmInfo(index).Format = 11 Or bitm.bitmInfo(index).Format = 6 Or bitm.bitmInfo(index).Format = 10 Then
+        If bitm.bitmInfo(index).Format = bitmEnum.BITM_FORMAT_DXT1 Or bitm.bitmInfo(index).Format = bitmEnum.BITM_FORMAT_DXT2AND3 Or bitm.bitmInfo(index).Format = bitmEnum.BITM_FORMAT_DXT4AND5 Or bitm.bitmInfo(index).Format = bitmEnum.BITM_FORMAT_A1R5G5B5 Or bitm.bitmInfo(index).Format = bitmEnum.BITM_FORMAT_A4R4G4B4 Or bitm.bitmInfo(index).Format = bitmEnum.BITM_FORMAT_A8R8G8B8 Or bitm.bitmInfo(index).Format = bitmEnum.BITM_FORMAT_R5G6B5 Or bitm.bitmInfo(index).Format = bitmEnum.BITM_FORMAT_X8R8G8B8 Then
             swiz = True
         Else
             swiz = False
@@ -277,16 +277,16 @@ Partial Public Class frmMain
         Dim current() As Byte = bitm.bitmInfo(index).ReadBin(FS) 'Read in compressed bitmap
         Select Case bitm.bitmInfo(index).Format
 
-            Case 14
+            Case bitmEnum.BITM_FORMAT_DXT1
                 decodedChunk = img.DecodeDXT1(h, w, current) 'Decompress bitmaps to decodedChunk
-            Case 15
+            Case bitmEnum.BITM_FORMAT_DXT2AND3
                 decodedChunk = img.DecodeDXT23(h, w, current)
-            Case 16
+            Case bitmEnum.BITM_FORMAT_DXT4AND5
                 decodedChunk = img.DecodeDXT45(h, w, current)
-            Case 10, 11
+            Case bitmEnum.BITM_FORMAT_X8R8G8B8, bitmEnum.BITM_FORMAT_A8R8G8B8
                 decodedChunk = SwizzlePicture(current, w, h, -1, 32, SwizzleType.DeSwizzle)
 
-            Case 6, 9
+            Case bitmEnum.BITM_FORMAT_R5G6B5, bitmEnum.BITM_FORMAT_A4R4G4B4
                 decodedChunk = img.Decode16(SwizzlePicture(current, w, h, -1, 16, SwizzleType.DeSwizzle), bitm.bitmInfo(index).Format)
 
             Case Else
@@ -347,8 +347,8 @@ Partial Public Class frmMain
             Dim h As Integer = .Height
 
             curbitm = .ReadBin(FS)
-            If bitm.bitmInfo(ii).Format = 11 Or bitm.bitmInfo(ii).Format = 10 Then curbitm = SwizzlePicture(curbitm, w, h, -1, 32, SwizzleType.DeSwizzle)
-            If bitm.bitmInfo(ii).Format = 8 Or bitm.bitmInfo(ii).Format = 6 Or bitm.bitmInfo(ii).Format = 9 Then curbitm = SwizzlePicture(curbitm, w, h, -1, 16, SwizzleType.DeSwizzle)
+            If bitm.bitmInfo(ii).Format = bitmEnum.BITM_FORMAT_A8R8G8B8 Or bitm.bitmInfo(ii).Format = bitmEnum.BITM_FORMAT_X8R8G8B8 Then curbitm = SwizzlePicture(curbitm, w, h, -1, 32, SwizzleType.DeSwizzle)
+            If bitm.bitmInfo(ii).Format = bitmEnum.BITM_FORMAT_A1R5G5B5 Or bitm.bitmInfo(ii).Format = bitmEnum.BITM_FORMAT_R5G6B5 Or bitm.bitmInfo(ii).Format = bitmEnum.BITM_FORMAT_A4R4G4B4 Then curbitm = SwizzlePicture(curbitm, w, h, -1, 16, SwizzleType.DeSwizzle)
 
             HEAD.generate(bitm.bitmInfo(ii))
             HEAD.writeStruct(BW)
@@ -408,17 +408,17 @@ Partial Public Class frmMain
         With hd.ddsd.ddfPixelFormat
             Select Case .FourCC
                 Case "DXT1"
-                    If bitm.bitmInfo(index).Format <> 14 Then
+                    If bitm.bitmInfo(index).Format <> bitmEnum.BITM_FORMAT_DXT1 Then
                         go = False
                         outmsg += "Bitmap being injected must be DXT1." & vbCrLf
                     End If
                 Case "DXT2", "DXT3"
-                    If bitm.bitmInfo(index).Format <> 15 Then
+                    If bitm.bitmInfo(index).Format <> bitmEnum.BITM_FORMAT_DXT2AND3 Then
                         go = False
                         outmsg += "Bitmap being injected must be DXT2 or DXT3." & vbCrLf
                     End If
                 Case "DXT4", "DXT5"
-                    If bitm.bitmInfo(index).Format <> 16 Then
+                    If bitm.bitmInfo(index).Format <> bitmEnum.BITM_FORMAT_DXT4AND5 Then
                         go = False
                         outmsg += "Bitmap being injected must be DXT4 or DXT5." & vbCrLf
                     End If
@@ -492,31 +492,31 @@ Partial Public Class frmMain
     Public Function ImageType(ByVal i As Integer) As String
         'Returns a string value of the bitmap type if given it's number
         Select Case i
-            Case 0
+            Case bitmEnum.BITM_FORMAT_A8
                 Return "A8"
-            Case 1
+            Case bitmEnum.BITM_FORMAT_Y8
                 Return "Y8"
-            Case 2
+            Case bitmEnum.BITM_FORMAT_AY8
                 Return "AY8"
-            Case 3
+            Case bitmEnum.BITM_FORMAT_A8Y8
                 Return "A8Y8"
-            Case 6
+            Case bitmEnum.BITM_FORMAT_R5G6B5
                 Return "R5G6B5"
-            Case 8
+            Case bitmEnum.BITM_FORMAT_A1R5G5B5
                 Return "A1R5G5B5"
-            Case 9
+            Case bitmEnum.BITM_FORMAT_A4R4G4B4
                 Return "A4R4G4B4"
-            Case 10
+            Case bitmEnum.BITM_FORMAT_X8R8G8B8
                 Return "X8R8G8B8"
-            Case 11
+            Case bitmEnum.BITM_FORMAT_A8R8G8B8
                 Return "A8R8G8B8"
-            Case 14
+            Case bitmEnum.BITM_FORMAT_DXT1
                 Return "DXT1"
-            Case 15
+            Case bitmEnum.BITM_FORMAT_DXT2AND3
                 Return "DXT2/DXT3"
-            Case 16
+            Case bitmEnum.BITM_FORMAT_DXT4AND5
                 Return "DXT4/DXT5"
-            Case 17
+            Case bitmEnum.BITM_FORMAT_P8
                 Return "P8"
             Case Else
                 Return "Unknown"

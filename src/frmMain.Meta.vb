@@ -25,10 +25,10 @@ Partial Public Class frmMain
             pbrStatus.Minimum = 0
             ' Each word advances the bar twice, once when read and once in the XML scan, hence
             ' twice the word count.
-            pbrStatus.Maximum = CInt(2 * metaCount)
+            pbrStatus.Maximum = 2 * metaCount
             pbrStatus.Value = 0
         End If
-        ReDim metaData(CInt(metaCount - 1))
+        ReDim metaData(metaCount - 1)
         Dim translation As Integer
         Dim outFile, tagName As String
         Dim pointer As Long
@@ -45,12 +45,12 @@ Partial Public Class frmMain
         ' When this is the currently open tag, the words come from curOpenMeta instead of the map
         ' file.
         If curPos = curPosition And curOpenMeta.Length = metaCount - 1 Then
-            For i = 0 To CInt(metaCount - 1)
+            For i = 0 To metaCount - 1
                 metaData(i) = curOpenMeta(i)
                 If Not batchExtract Then pbrStatus.Value = pbrStatus.Value + 1
             Next
         Else
-            For i = 0 To CInt(metaCount - 1)
+            For i = 0 To metaCount - 1
                 ' Words are kept as decimal strings and turned back into Int32 by CInt when
                 ' written.
                 metaData(i) = CStr(br.ReadInt32())
@@ -134,7 +134,7 @@ Partial Public Class frmMain
                             If i > 0 Then
                                 tagName = ConvertToString(CInt(metaData(i - 1)))
                             Else
-                                tagName = CStr(0)
+                                tagName = "0"
                             End If
                             ' A Dependency has a tag class in front of the ID and a LoneID does
                             ' not. Both record the class and path of the referenced tag so it can
@@ -254,7 +254,7 @@ Partial Public Class frmMain
     ''' </summary>
     Public Function StartBatchExtract() As Object
         pbrStatus.Minimum = 1
-        pbrStatus.Maximum = CInt(HaloMap.tagCount)
+        pbrStatus.Maximum = HaloMap.tagCount
         ofdFolder.Description = "Batch Extract"
         If ofdFolder.ShowDialog() = DialogResult.Cancel Then Exit Function
         If ofdFolder.SelectedPath = "" Then Exit Function
@@ -271,7 +271,7 @@ Partial Public Class frmMain
         Application.DoEvents()
         Dim tagClass, tagFileName As String
         Dim i As Integer
-        For i = 1 To CInt(HaloMap.tagCount)
+        For i = 1 To HaloMap.tagCount
             Application.DoEvents()
             tagClass = HaloMap.tag(i).tagClass
             ' "<fx>" contains characters Windows forbids in file names, and "sfx+" is renamed

@@ -397,12 +397,10 @@ Partial Public Class frmMain
         Dim BW As New BinaryWriter(FS)
         Dim hd As New DDS_HEADER_STRUCTURE
         hd.readStruct(br)
-        Dim msg As String
         Dim outmsg As String
         If hd.magic <> "DDS " Then
-            msg = "Invalid Header: " & vbCrLf & "You must choose a valid DDS format texture."
             FS.Close()
-            Return msg
+            Return "Invalid Header: " & vbCrLf & "You must choose a valid DDS format texture."
         End If
         Dim go As Boolean = True
         With hd.ddsd.ddfPixelFormat
@@ -535,7 +533,7 @@ Partial Public Class frmMain
         BR.BaseStream.Position = HaloMap.tag(POS).MetaOffset + 40
         mode.modelFirstOffset = BR.ReadInt32() - HaloMap.mapMagic
         MsgBox(Hex(mode.modelFirstOffset))
-        If Not TableFitsInStream(FS, CLng(mode.modelFirstOffset) + 52, mode.modelCount, 100, 8) Then
+        If Not TableFitsInStream(FS, mode.modelFirstOffset + 52, mode.modelCount, 100, 8) Then
             BR.Close()
             FS.Close()
             Throw New EndOfStreamException("The model table lies outside the map file.")

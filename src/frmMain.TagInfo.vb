@@ -76,7 +76,7 @@ Partial Public Class frmMain
                                 ' "0".
                                 strDependencyTagClass = ConvertToString(CInt(curOpenMeta(tempInt - 1)))
                             Else
-                                strDependencyTagClass = CStr(0)
+                                strDependencyTagClass = "0"
                             End If
                             If HaloMap.IsTag(strDependencyTagClass) = True Then
                                 If DependencySc.radDependencies.Checked = True Then
@@ -236,11 +236,9 @@ Partial Public Class frmMain
             If strTagClass = "sfx+" Then
                 strTagClass = "sfx-"
             End If
-            Dim PluginFolder As String = "Plugins\Halo2\"
-            strPluginSection = PluginFolder
+            strPluginSection = "Plugins\Halo2\"
         Else 'Halo 1
-            Dim PluginFolder As String = "Plugins\Halo1\"
-            strPluginSection = PluginFolder
+            strPluginSection = "Plugins\Halo1\"
         End If
         If TagEditScEnabled = True Then
             stbStatus.Text = "Status: Loading Plugin"
@@ -550,7 +548,7 @@ Partial Public Class frmMain
             ' Reads the word, then steps back 4 bytes and reads the same bytes one by one. Word i
             ' ends up in curOpenMeta(i) and its file-order bytes in curBytes(4i) to curBytes(4i +
             ' 3).
-            curOpenMeta(tempInt) = CInt(binReader.ReadInt32)
+            curOpenMeta(tempInt) = binReader.ReadInt32
             binReader.BaseStream.Position -= 4
             ' Read data as bytes. . .
             curBytes(numInByte) = binReader.ReadByte
